@@ -30,14 +30,13 @@ Public Class Alerts
     ''' These names are for display beside the integer IDs. Per the summary below, they are
     ''' filled only by a query that returns them.
     ''' </summary>
-    <IgnoreColumn> _
     Private _toName As String
-    <IgnoreColumn> _
     Private _fromName As String
 
     ''' <summary>
     ''' Properties only for filling a grid with a join query
     ''' </summary>
+    <IgnoreColumn> _
     Public Property ToName As String
         Get
             Return Me._toName
@@ -46,6 +45,7 @@ Public Class Alerts
             Me._toName = value
         End Set
     End Property
+    <IgnoreColumn> _
     Public Property FromName As String
         Get
             Return Me._fromName

@@ -132,9 +132,9 @@ Public Class MembersCertlinkController
     ''' All three conditions must match. Display is compared with a Boolean parameter, even
     ''' though the property exposes it as a string.
     ''' </summary>
-    Public Function GetMembersCertlinksByCompanyIDDisplayIsApproved(_companyId As Integer, _display As Boolean, _isApproved As Boolean) As IEnumerable(Of MembersCertifications)
+    Public Function GetMembersCertlinksByCompanyIDDisplayIsApproved(_companyId As Integer, _display As Boolean, _isApproved As Boolean) As IEnumerable(Of MembersCertlink)
 
-        Dim _membersCertlink As IEnumerable(Of MembersCertifications)
+        Dim _membersCertlink As IEnumerable(Of MembersCertlink)
 
         Using ctx As IDataContext = DataContext.Instance()
 
@@ -149,8 +149,8 @@ Public Class MembersCertlinkController
     ''' <summary>
     ''' Filters on display only, so approved and unapproved certifications are both returned.
     ''' </summary>
-    Public Function GetByCompanyIDDisplay(_companyId As Integer, _display As Boolean) As IEnumerable(Of MembersCertifications)
-        Dim _membersCertlink As IEnumerable(Of MembersCertifications)
+    Public Function GetByCompanyIDDisplay(_companyId As Integer, _display As Boolean) As IEnumerable(Of MembersCertlink)
+        Dim _membersCertlink As IEnumerable(Of MembersCertlink)
 
         Using ctx As IDataContext = DataContext.Instance()
 
@@ -165,8 +165,8 @@ Public Class MembersCertlinkController
     ''' <summary>
     ''' Filters on approval only, so both displayed and hidden certifications are returned.
     ''' </summary>
-    Public Function GetMembersCertlinksByCompanyIDIsApproved(_companyId As Integer, _isApproved As Boolean) As IEnumerable(Of MembersCertifications)
-        Dim _membersCertlink As IEnumerable(Of MembersCertifications)
+    Public Function GetMembersCertlinksByCompanyIDIsApproved(_companyId As Integer, _isApproved As Boolean) As IEnumerable(Of MembersCertlink)
+        Dim _membersCertlink As IEnumerable(Of MembersCertlink)
 
         Using ctx As IDataContext = DataContext.Instance()
 
