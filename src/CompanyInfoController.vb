@@ -120,11 +120,10 @@ Public Class CompanyInfoController
     End Function
 
     ''' <summary>
-    ''' _portalId is not used here. This returns the same rows as GetCompanyInfo(), for all
-    ''' portals. Use GetCompanyInfosByPortal to filter by portal.
+    ''' The same as GetCompanyInfosByPortal: the companies of that portal.
     ''' </summary>
     Public Function GetCompanyInfos(_portalId As Integer) As IEnumerable(Of CompanyInfo)
-        Return GetCompanyInfo()
+        Return GetCompanyInfosByPortal(_portalId)
     End Function
 
     Public Function GetCompanyInfosByPortal(_portalId As Integer) As IEnumerable(Of CompanyInfo)

@@ -712,11 +712,11 @@ Public Class MembersInfo
         End Set
     End Property
 
-    Public Property SortPriority() As Integer
+    Public Property SortPriority() As Boolean
         Get
             Return _SortPriority
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As Boolean)
             _SortPriority = Value
         End Set
     End Property
@@ -1080,7 +1080,7 @@ Public Class MembersInfoController
 
     Public Sub DeleteMembersInfo(ByVal t As Integer)
         Dim mem = GetMembersInfo(t)
-
+        DeleteMembersInfo(mem)
     End Sub
 
     ''' <summary>
@@ -1104,7 +1104,7 @@ Public Class MembersInfoController
         Try
             Dim _rep As IRepository(Of MembersInfo) = _context.GetRepository(Of MembersInfo)()
 
-            Dim _member As MembersInfo = _rep.Get(_memberID)
+            Dim _member As MembersInfo = _rep.Get(_memberID).FirstOrDefault()
 
             _rep.Delete(_member)
 

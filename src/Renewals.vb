@@ -20,44 +20,64 @@ Public Class Renewals
     Private _term As Integer
     Private _IsActive As Boolean
     ''' <summary>
-    ''' Every property has only a getter, so callers cannot change a loaded renewal through this
-    ''' class.
+    ''' The setters are there for the data layer, which fills a renewal from the view.
     ''' </summary>
-    Public ReadOnly Property memberID() As Integer
+    Public Property memberID() As Integer
         Get
             Return _memberID
         End Get
+        Set(value As Integer)
+            _memberID = value
+        End Set
     End Property
-    Public ReadOnly Property firstname() As String
+    Public Property firstname() As String
         Get
             Return _firstname
         End Get
+        Set(value As String)
+            _firstname = value
+        End Set
     End Property
-    Public ReadOnly Property lastname() As String
+    Public Property lastname() As String
         Get
             Return _lastname
         End Get
+        Set(value As String)
+            _lastname = value
+        End Set
     End Property
 
-    Public ReadOnly Property contractdate() As Date
+    Public Property contractdate() As Date
         Get
             Return _contractDate
         End Get
+        Set(value As Date)
+            _contractDate = value
+        End Set
     End Property
-    Public ReadOnly Property renewal() As Date
+    Public Property renewal() As Date
         Get
             Return _renewal
         End Get
+        Set(value As Date)
+            _renewal = value
+        End Set
     End Property
-    Public ReadOnly Property term() As Integer
+    Public Property term() As Integer
         Get
             Return _term
         End Get
+        Set(value As Integer)
+            _term = value
+        End Set
     End Property
-    Public ReadOnly Property isActive() As Boolean
+    Public Property isActive() As Boolean
         Get
             Return _IsActive
         End Get
+        Set(value As Boolean)
+            _IsActive = value
+        End Set
     End Property
 End Class
 

@@ -20,3 +20,164 @@ CREATE TABLE CYTEREL_Links (
   lastApprovedBy INT,
   lastApprovedDate DATETIME
 );
+
+CREATE TABLE CYTEREL_Members (
+  memberID INT AUTO_INCREMENT PRIMARY KEY,
+  UserID INT,
+  IsActive BOOLEAN,
+  IsAdmin BOOLEAN,
+  displayname TEXT,
+  displaylocaiton TEXT,
+  firstname TEXT,
+  lastname TEXT,
+  propername TEXT,
+  email TEXT,
+  spouse TEXT,
+  children TEXT,
+  middle_initial TEXT,
+  phone TEXT,
+  phoneShow BOOLEAN,
+  phone2 TEXT,
+  phone2Show BOOLEAN,
+  phone3 TEXT,
+  phone3Show BOOLEAN,
+  phone4 TEXT,
+  phone4Show BOOLEAN,
+  home TEXT,
+  cell TEXT,
+  cellShow BOOLEAN,
+  fax TEXT,
+  faxShow BOOLEAN,
+  address TEXT,
+  city TEXT,
+  state TEXT,
+  zip TEXT,
+  imgURL TEXT,
+  webImage TEXT,
+  webImageApproved BOOLEAN,
+  birthdate DATETIME,
+  po_box TEXT,
+  po_city TEXT,
+  po_state TEXT,
+  po_zip TEXT,
+  state_license TEXT,
+  show_stateLic BOOLEAN,
+  certifications TEXT,
+  memberships TEXT,
+  homepage_dispalytext TEXT,
+  updated_by INT,
+  updated_date DATETIME,
+  webLocation1 TEXT,
+  webLocation2 TEXT,
+  webLocation3 TEXT,
+  fhpID INT,
+  SendRequetsToEmail BOOLEAN,
+  SendRequestsToSMS BOOLEAN,
+  SMSCarrier TEXT,
+  BusinessRole TEXT,
+  ReceiveLibraryUpdates BOOLEAN,
+  CompanyID INT,
+  License1 TEXT,
+  License1Show BOOLEAN,
+  License2 TEXT,
+  License2Show BOOLEAN,
+  License3 TEXT,
+  License3Show BOOLEAN,
+  License4 TEXT,
+  License4Show BOOLEAN,
+  SignedNonCompete BOOLEAN,
+  SignedNonCompeteDate DATETIME,
+  DisplayOnWeb BOOLEAN,
+  SortPriority BOOLEAN,
+  insurance_proof BOOLEAN,
+  insurance_titleorcarrier TEXT,
+  insurance_startdate DATETIME,
+  insurance_expdate DATETIME,
+  insurance_genliability TEXT,
+  insurance_genaggregate TEXT,
+  insurance_prodcomp TEXT,
+  insurance_personalinjury TEXT,
+  insurance_eachoccur TEXT,
+  insurance_fire TEXT,
+  insurance_medical TEXT,
+  insurance_proffliability TEXT,
+  insurance_onfile BOOLEAN,
+  IsStaff BOOLEAN,
+  insurance_additioninfo TEXT,
+  -- Set by the site; MembersInfo does not map them. The renewal list reads them.
+  ContractDate DATETIME,
+  Term INT
+);
+
+CREATE TABLE CYTEREL_CompanyInfo (
+  CompanyID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  IsCYTEREL BOOLEAN,
+  IsActive BOOLEAN,
+  hasWebsite BOOLEAN,
+  web_address TEXT,
+  corp_name TEXT,
+  showcorp_name BOOLEAN,
+  guarnty_received BOOLEAN,
+  address TEXT,
+  city TEXT,
+  state TEXT,
+  zip TEXT,
+  ups_address TEXT,
+  ups_city TEXT,
+  ups_state TEXT,
+  ups_zip TEXT,
+  shipping_same BOOLEAN,
+  performance_rating TEXT,
+  franchisee_number TEXT,
+  years_annual_meeting TEXT,
+  awards TEXT,
+  slogan TEXT,
+  companyemail TEXT,
+  officephone TEXT,
+  updated_by INT,
+  updated_date DATETIME,
+  NonRenew BOOLEAN,
+  NonRenewDate DATETIME,
+  Termination BOOLEAN,
+  TerminationDate DATETIME,
+  LeftSystem BOOLEAN,
+  LeftSystemDate DATETIME,
+  SoldFranchise BOOLEAN,
+  SoldFranchiseDate DATETIME,
+  SoldFranchiseTo TEXT
+);
+
+CREATE VIEW vw_CYTERELRenewalList AS
+  SELECT memberID AS MemberID, firstname AS Firstname, lastname AS Lastname, ContractDate,
+         DATE_ADD(ContractDate, INTERVAL Term YEAR) AS Renewal, Term, IsActive
+  FROM CYTEREL_Members;
+
+CREATE PROCEDURE _CYTEREL_members_GetByPortalID(p_PortalID INT)
+  SELECT m.* FROM CYTEREL_Members m JOIN CYTEREL_CompanyInfo c ON c.CompanyID = m.CompanyID
+  WHERE c.PortalID = p_PortalID;
+
+CREATE PROCEDURE _CYTEREL_members_GetOwner(p_CompanyID INT)
+  SELECT * FROM CYTEREL_Members WHERE CompanyID = p_CompanyID AND BusinessRole = 'Owner';
+
+CREATE PROCEDURE _CYTEREL_members_GetByIsCYTERELIsActive(p_IsCYTEREL BOOLEAN, p_IsActive BOOLEAN)
+  SELECT m.* FROM CYTEREL_Members m JOIN CYTEREL_CompanyInfo c ON c.CompanyID = m.CompanyID
+  WHERE c.IsCYTEREL = p_IsCYTEREL AND m.IsActive = p_IsActive;
+
+CREATE PROCEDURE _CYTEREL_members_FindFranchisee(p_IsActive VARCHAR(1), p_Firstname VARCHAR(255),
+    p_Lastname VARCHAR(255), p_Email VARCHAR(255), p_State VARCHAR(255))
+  SELECT * FROM CYTEREL_Members
+  WHERE (NULLIF(p_IsActive, '') IS NULL OR IsActive = p_IsActive)
+    AND (NULLIF(p_Firstname, '') IS NULL OR firstname = p_Firstname)
+    AND (NULLIF(p_Lastname, '') IS NULL OR lastname = p_Lastname)
+    AND (NULLIF(p_Email, '') IS NULL OR email = p_Email)
+    AND (NULLIF(p_State, '') IS NULL OR state = p_State);
+
+CREATE PROCEDURE _CYTEREL_members_GetExpiredInsurance(p_CurrentDate DATETIME)
+  SELECT * FROM CYTEREL_Members WHERE insurance_expdate < p_CurrentDate;
+
+CREATE PROCEDURE _CYTEREL_members_CheckUserName(p_Username VARCHAR(255))
+  SELECT * FROM Users WHERE Username = p_Username;
+
+CREATE PROCEDURE _CYTEREL_members_GetModuleByName(p_ModuleTitle VARCHAR(255), p_PortalID INT)
+  SELECT * FROM Modules WHERE ModuleTitle = p_ModuleTitle AND PortalID = p_PortalID;

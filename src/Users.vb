@@ -44,7 +44,7 @@ Public Class Users
     Public ReadOnly Property LoweredEmail() As String
         Get
             ' ToLower uses the current culture, so the result can differ between server cultures.
-            Return _loweredEmail.ToLower()
+            Return Email.ToLower()
         End Get
     End Property
 End Class

@@ -7,3 +7,12 @@ Friend Module Rows
         Return _last
     End Function
 End Module
+
+''' <summary>Writes rows of the host's own tables, which the component reads but never writes.</summary>
+Friend Module Host
+    Friend Sub Sql(text As String, ParamArray args() As Object)
+        Using ctx As IDataContext = DataContext.Instance()
+            ctx.ExecuteQuery(Of Object)(CommandType.Text, text, args)
+        End Using
+    End Sub
+End Module
