@@ -47,17 +47,12 @@ Public Class MembersCertlink
 
     Public Property verificationURL As String
 
-    ''' <summary>
-    ''' Stored as Boolean but exposed as String. Get returns "True" or "False". Set goes through
-    ''' CBool, which takes "True" or "False" in any case and numeric text ("0" gives False, "1"
-    ''' or "5" gives True). Any other text throws InvalidCastException.
-    ''' </summary>
-    Public Property display As String
+    Public Property display As Boolean
         Get
-            Return CStr(_display)
+            Return _display
         End Get
-        Set(value As String)
-            _display = CBool(value)
+        Set(value As Boolean)
+            _display = value
         End Set
     End Property
 
@@ -129,8 +124,7 @@ Public Class MembersCertlinkController
     End Function
 
     ''' <summary>
-    ''' All three conditions must match. Display is compared with a Boolean parameter, even
-    ''' though the property exposes it as a string.
+    ''' All three conditions must match.
     ''' </summary>
     Public Function GetMembersCertlinksByCompanyIDDisplayIsApproved(_companyId As Integer, _display As Boolean, _isApproved As Boolean) As IEnumerable(Of MembersCertlink)
 

@@ -181,3 +181,111 @@ CREATE PROCEDURE _CYTEREL_members_CheckUserName(p_Username VARCHAR(255))
 
 CREATE PROCEDURE _CYTEREL_members_GetModuleByName(p_ModuleTitle VARCHAR(255), p_PortalID INT)
   SELECT * FROM Modules WHERE ModuleTitle = p_ModuleTitle AND PortalID = p_PortalID;
+
+CREATE TABLE CYTEREL_members_notes (
+  noteID INT AUTO_INCREMENT PRIMARY KEY,
+  memberID INT,
+  CompanyID INT,
+  note TEXT,
+  IsNews BOOLEAN,
+  IsAlert BOOLEAN,
+  addedDate DATETIME,
+  addedBy INT
+);
+
+CREATE TABLE CYTEREL_Members_Certlink (
+  certlinkID INT AUTO_INCREMENT PRIMARY KEY,
+  memberID INT,
+  CompanyID INT,
+  certID INT,
+  EffectiveDate DATETIME,
+  Title TEXT,
+  verificationURL TEXT,
+  display BOOLEAN,
+  isApproved BOOLEAN
+);
+
+CREATE TABLE CYTEREL_members_serviceslink (
+  ServicesLinkID INT AUTO_INCREMENT PRIMARY KEY,
+  servicesID INT,
+  MemberID INT,
+  CompanyID INT,
+  DateAdded DATETIME
+);
+
+CREATE TABLE CYTEREL_Members_CountyLink (
+  CountyLinkID INT AUTO_INCREMENT PRIMARY KEY,
+  MemberID INT,
+  CompanyID INT,
+  MemberTerritoryID INT,
+  County TEXT
+);
+
+CREATE TABLE CYTEREL_Members_Mapink (
+  MapLinkID INT AUTO_INCREMENT PRIMARY KEY,
+  MemberID INT,
+  CompanyID INT,
+  MemberTerritoryID INT,
+  MapURL TEXT,
+  MapDescriptions TEXT
+);
+
+CREATE TABLE CYTEREL_members_statelink (
+  StateLinkID INT AUTO_INCREMENT PRIMARY KEY,
+  MemberID INT,
+  MemberTerritoryID INT,
+  CompanyID INT,
+  State TEXT
+);
+
+-- Postal codes, loaded by the site. Country is 'USA' or 'Canada'.
+CREATE TABLE CYTEREL_ZipCodes (
+  ZipCode VARCHAR(10),
+  City TEXT,
+  County TEXT,
+  State TEXT,
+  Country VARCHAR(10),
+  Latitude DOUBLE,
+  Longitude DOUBLE,
+  PRIMARY KEY (ZipCode, Country)
+);
+
+-- Members whose postal code lies in the given city, county and state of a country; an empty or NULL term matches any.
+CREATE PROCEDURE _CYTEREL_members_FindByCityCountyState(p_Country VARCHAR(10), p_City TEXT, p_County TEXT, p_State TEXT)
+  SELECT m.memberID, c.PortalID, m.firstname, m.lastname, m.displayname, m.displaylocaiton, c.corp_name, m.propername,
+         m.email, m.phone, m.phoneShow, m.phone2, m.phone2Show, m.phone3, m.phone3Show, m.phone4, m.phone4Show,
+         m.cell, m.cellShow, m.webLocation1, m.webLocation2, m.webLocation3
+  FROM CYTEREL_Members m
+  JOIN CYTEREL_CompanyInfo c ON c.CompanyID = m.CompanyID
+  JOIN CYTEREL_ZipCodes z ON z.ZipCode = m.zip AND z.Country = p_Country
+  WHERE (NULLIF(p_City, '') IS NULL OR z.City = p_City)
+    AND (NULLIF(p_County, '') IS NULL OR z.County = p_County)
+    AND (NULLIF(p_State, '') IS NULL OR z.State = p_State);
+
+CREATE PROCEDURE _CYTEREL_members_FindByCityCountyStateUSA(p_City TEXT, p_County TEXT, p_State TEXT)
+  CALL _CYTEREL_members_FindByCityCountyState('USA', p_City, p_County, p_State);
+
+CREATE PROCEDURE _CYTEREL_members_FindByCityCountyStateCanada(p_City TEXT, p_County TEXT, p_State TEXT)
+  CALL _CYTEREL_members_FindByCityCountyState('Canada', p_City, p_County, p_State);
+
+-- Active members whose postal code lies within p_Miles of p_Zip in a country (great-circle distance), nearest first.
+CREATE PROCEDURE _CYTEREL_members_FindClose(p_Country VARCHAR(10), p_Zip VARCHAR(10), p_Miles INT)
+  SELECT * FROM (
+    SELECT m.memberID, c.PortalID, m.firstname, m.lastname, m.displayname, m.displaylocaiton, c.corp_name, m.propername,
+           m.email, m.phone, m.phoneShow, m.phone2, m.phone2Show, m.phone3, m.phone3Show, m.phone4, m.phone4Show,
+           m.cell, m.cellShow, m.webLocation1, m.webLocation2, m.webLocation3,
+           ROUND(3959 * ACOS(LEAST(1, COS(RADIANS(o.Latitude)) * COS(RADIANS(z.Latitude)) * COS(RADIANS(z.Longitude - o.Longitude))
+                                    + SIN(RADIANS(o.Latitude)) * SIN(RADIANS(z.Latitude)))), 1) AS miles
+    FROM CYTEREL_Members m
+    JOIN CYTEREL_CompanyInfo c ON c.CompanyID = m.CompanyID
+    JOIN CYTEREL_ZipCodes z ON z.ZipCode = m.zip AND z.Country = p_Country
+    JOIN CYTEREL_ZipCodes o ON o.ZipCode = p_Zip AND o.Country = p_Country
+    WHERE m.IsActive = 1) AS found
+  WHERE miles <= p_Miles
+  ORDER BY miles;
+
+CREATE PROCEDURE _CYTEREL_members_FindCloseUSA(p_Zip VARCHAR(10), p_Miles INT)
+  CALL _CYTEREL_members_FindClose('USA', p_Zip, p_Miles);
+
+CREATE PROCEDURE _CYTEREL_members_FindCloseCanada(p_Zip VARCHAR(10), p_Miles INT)
+  CALL _CYTEREL_members_FindClose('Canada', p_Zip, p_Miles);

@@ -3,19 +3,6 @@ Public Class MembersTests
     Private ReadOnly _members As New MembersInfoController()
     Private ReadOnly _companies As New CompanyInfoController()
 
-    Private Function NewCompany(portal As Integer, Optional isCYTEREL As Boolean = True) As CompanyInfo
-        Dim company As New CompanyInfo With {.PortalID = portal, .IsCYTEREL = isCYTEREL, .IsActive = True, .corp_name = "Corp " & portal}
-        _companies.CreateCompanyInfo(company)
-        Return company
-    End Function
-
-    Private Function NewMember(company As CompanyInfo, Optional configure As Action(Of MembersInfo) = Nothing) As MembersInfo
-        Dim member As New MembersInfo With {.CompanyID = company.CompanyID, .UserID = NewId(), .IsActive = True, .firstname = "Ann", .lastname = "Lee" & NewId(), .email = "ann@localhost", .state = "CO"}
-        If configure IsNot Nothing Then configure(member)
-        _members.CreateMembersInfo(member)
-        Return member
-    End Function
-
     Private Shared Function Ids(rows As IEnumerable(Of MembersInfo)) As Integer()
         Return rows.Select(Function(m) m.memberID).OrderBy(Function(i) i).ToArray()
     End Function
