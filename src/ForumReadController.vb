@@ -16,12 +16,11 @@ Imports DotNetNuke.Data
 ''' </summary>
 Public Class ForumReadController
     ''' <summary>
-    ''' Get(Of Integer) filters on the Scope column of ForumRead rather than calling GetById.
-    ''' Only the first match is returned, or Nothing when there is none.
+    ''' Looks the read mark up by its ID, or returns Nothing when there is none.
     ''' </summary>
     Public Function GetForumRead(ByVal _ID As Integer) As ForumRead
         Using db As IDataContext = DataContext.Instance()
-            Return db.GetRepository(Of ForumRead)().Get(Of Integer)(_ID).FirstOrDefault()
+            Return db.GetRepository(Of ForumRead)().GetById(Of Integer)(_ID)
         End Using
     End Function
     Public Function GetForumReads() As IEnumerable(Of ForumRead)

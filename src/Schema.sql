@@ -289,3 +289,67 @@ CREATE PROCEDURE _CYTEREL_members_FindCloseUSA(p_Zip VARCHAR(10), p_Miles INT)
 
 CREATE PROCEDURE _CYTEREL_members_FindCloseCanada(p_Zip VARCHAR(10), p_Miles INT)
   CALL _CYTEREL_members_FindClose('Canada', p_Zip, p_Miles);
+
+CREATE TABLE CYTERELForum_Groups (
+  GroupID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  GroupName TEXT,
+  GroupDescription TEXT,
+  SortOrder INT
+);
+
+CREATE TABLE CYTERELForum_Forums (
+  ForumID INT AUTO_INCREMENT PRIMARY KEY,
+  GroupID INT,
+  IsAdmin BOOLEAN,
+  ForumName TEXT,
+  ForumDescription TEXT,
+  TotalThreads INT,
+  TotalPosts INT,
+  LastPostBy INT,
+  LastPostDate DATETIME,
+  SortOrder INT,
+  IsLocked BOOLEAN
+);
+
+CREATE TABLE CYTERELForum_Threads (
+  ThreadID INT AUTO_INCREMENT PRIMARY KEY,
+  ParentThread INT,
+  ForumID INT,
+  IsLocked BOOLEAN,
+  IsPinned BOOLEAN,
+  Views INT,
+  Replies INT,
+  LastPostedBy INT,
+  LastPostedDate DATETIME,
+  UserID INT,
+  ActiveThread BOOLEAN,
+  ThreadDate DATETIME,
+  ThreadSubject TEXT,
+  ThreadBody TEXT,
+  ThreadImage TEXT,
+  UpdatedDate DATETIME,
+  UpdatedBy INT
+);
+
+CREATE TABLE CYTERELForum_Read (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  UserID INT,
+  ForumID INT,
+  ThreadID INT,
+  LastViewed DATETIME
+);
+
+CREATE TABLE CYTERELForum_Notification (
+  NotificationID INT AUTO_INCREMENT PRIMARY KEY,
+  ThreadID INT,
+  UserID INT,
+  CreatedDate DATETIME
+);
+
+-- The forum's threads under a parent thread that the user has no read mark for, or that were posted to after it.
+CREATE PROCEDURE _CYTERELForum_Threads_GetUnReadThreads(p_ForumID INT, p_ParentThreadID INT, p_UserID INT)
+  SELECT t.* FROM CYTERELForum_Threads t
+  LEFT JOIN CYTERELForum_Read r ON r.ThreadID = t.ThreadID AND r.UserID = p_UserID
+  WHERE t.ForumID = p_ForumID AND t.ParentThread = p_ParentThreadID
+    AND (r.ID IS NULL OR t.LastPostedDate > r.LastViewed);
