@@ -13,7 +13,7 @@ Imports System.Web.Caching
 ''' not per change.
 ''' </summary>
 <TableName("CYTEREL_frachisee_changes")>
-<PrimaryKey("changeID", AutoIncrement:=True)>
+<PrimaryKey("changedID", AutoIncrement:=True)>
 <Cacheable("CYTERELFranchiseeChanges", CacheItemPriority.Normal, 20)>
 <Scope("memberID")>
 Public Class FranchiseeChanges
@@ -58,16 +58,12 @@ Public Class FranchiseeChanges
             _memberID = Value
         End Set
     End Property
-    ''' <summary>
-    ''' The value is stored as text but exposed as an Integer. Setting 42 stores "42". On read,
-    ''' CInt converts the text back, so a stored value that is not numeric throws.
-    ''' </summary>
-    Public Property PortalName() As Integer
+    Public Property PortalName() As String
         Get
-            Return CInt(_PortalName)
+            Return _PortalName
         End Get
-        Set(ByVal Value As Integer)
-            _PortalName = CStr(Value)
+        Set(ByVal Value As String)
+            _PortalName = Value
         End Set
     End Property
     Public Property FranchiseeName() As String

@@ -9,13 +9,11 @@ Imports System.Collections.Generic
 
 Public Class FranchiseeChangesController
     ''' <summary>
-    ''' Get(Of Integer) filters on the Scope column, which is memberID for this class. The
-    ''' argument is therefore matched against memberID, and the first row found is returned, or
-    ''' Nothing.
+    ''' GetById looks the change up by its changedID key, and returns Nothing when there is none.
     ''' </summary>
     Public Function GetFranchiseeChangesByChangedID(ByVal _changedID As Integer) As FranchiseeChanges
         Using db As IDataContext = DataContext.Instance()
-            Return db.GetRepository(Of FranchiseeChanges)().Get(Of Integer)(_changedID).FirstOrDefault()
+            Return db.GetRepository(Of FranchiseeChanges)().GetById(Of Integer)(_changedID)
         End Using
     End Function
 

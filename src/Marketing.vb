@@ -16,7 +16,7 @@ Imports System.Web.Caching
 ''' marketingID.
 ''' </summary>
 <TableName("CYTEREL_Marketingr")>
-<PrimaryKey("HmarketingID", AutoIncrement:=True)>
+<PrimaryKey("marketingID", AutoIncrement:=True)>
 <Cacheable("Marketing", CacheItemPriority.Normal, 20)>
 <Scope("marketingID")>
 Public Class Marketing

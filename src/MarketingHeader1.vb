@@ -70,7 +70,7 @@ Public Class MarketingHeader1
             _MemberID = Value
         End Set
     End Property
-    Public Property Active() As Boolean
+    Public Property IsActive() As Boolean
         Get
             Return _Active
         End Get

@@ -149,7 +149,7 @@ Public Class MarketingHeader
     End Property
 
     Private _Active As Boolean
-    Public Property Active() As Boolean
+    Public Property IsActive() As Boolean
         Get
             Return _Active
         End Get

@@ -353,3 +353,82 @@ CREATE PROCEDURE _CYTERELForum_Threads_GetUnReadThreads(p_ForumID INT, p_ParentT
   LEFT JOIN CYTERELForum_Read r ON r.ThreadID = t.ThreadID AND r.UserID = p_UserID
   WHERE t.ForumID = p_ForumID AND t.ParentThread = p_ParentThreadID
     AND (r.ID IS NULL OR t.LastPostedDate > r.LastViewed);
+
+CREATE TABLE CYTEREL_Marketingr (
+  marketingID INT AUTO_INCREMENT PRIMARY KEY,
+  NPIfirstEmailSubject TEXT,
+  NPIfirstEmail TEXT,
+  NPIsecondEmailSubject TEXT,
+  NPIsecondEmail TEXT,
+  NPIthirdEmailSubject TEXT,
+  NPIthirdEmail TEXT,
+  NPIforthEmailSubject TEXT,
+  NPIforthEmail TEXT,
+  GPIfirstEmailSubject TEXT,
+  GPIfirstEmail TEXT,
+  GPIsecondEmailSubject TEXT,
+  GPIsecondEmail TEXT,
+  GPIthirdEmailSubject TEXT,
+  GPIthirdEmail TEXT,
+  GPIforthEmailSubject TEXT,
+  GPIforthEmail TEXT,
+  CYTERELEmail TEXT,
+  ALTEVIAEmail TEXT
+);
+
+CREATE TABLE CYTEREL_Marketing_Type (
+  TypeID INT AUTO_INCREMENT PRIMARY KEY,
+  Name TEXT,
+  Active BOOLEAN,
+  CreatedDate DATETIME,
+  CreatedByUser INT,
+  LastUpdatedDate DATETIME,
+  LastUpdatedByUser INT
+);
+
+CREATE TABLE CYTEREL_Marketing_Version (
+  VersionID INT AUTO_INCREMENT PRIMARY KEY,
+  TypeID INT,
+  Name TEXT,
+  HTMLContent TEXT,
+  Active BOOLEAN,
+  IsCYTEREL BOOLEAN,
+  CreatedDate DATETIME,
+  CreatedByUser INT,
+  LastUpdatedDate DATETIME,
+  LastUpdatedByUser INT
+);
+
+CREATE TABLE CYTEREL_Marketing_Header (
+  HeaderID INT AUTO_INCREMENT PRIMARY KEY,
+  HeaderName TEXT,
+  HTMLContent TEXT,
+  MemberID INT,
+  IsActive BOOLEAN,
+  IsCYTEREL BOOLEAN,
+  CreatedDate DATETIME,
+  CreatedByUser INT,
+  LastUpdatedDate DATETIME,
+  LastUpdatedByUser INT
+);
+
+CREATE TABLE CYTEREL_frachisee_changes (
+  changedID INT AUTO_INCREMENT PRIMARY KEY,
+  DateChanged DATETIME,
+  memberID INT,
+  PortalName TEXT,
+  FranchiseeName TEXT,
+  ProfileSection TEXT,
+  Changes TEXT
+);
+
+-- A type's versions, with the type's name.
+CREATE PROCEDURE _CYTEREL_marketing_version_GetAllWithTypeName(p_TypeID INT)
+  SELECT v.*, t.Name AS TypeName FROM CYTEREL_Marketing_Version v
+  JOIN CYTEREL_Marketing_Type t ON t.TypeID = v.TypeID
+  WHERE v.TypeID = p_TypeID;
+
+-- Every header, with its member's display name (none for the global headers, MemberID 0).
+CREATE PROCEDURE _CYTEREL_marketing_header_GetHeadersWithMemberName()
+  SELECT h.*, m.displayname AS MemberName FROM CYTEREL_Marketing_Header h
+  LEFT JOIN CYTEREL_Members m ON m.memberID = h.MemberID;
