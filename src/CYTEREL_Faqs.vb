@@ -41,16 +41,12 @@ Public Class Faqs1
             _moduleDefID = Value
         End Set
     End Property
-    ''' <summary>
-    ''' The title is kept as text but read and written as a whole number.
-    ''' </summary>
-    Public Property ModuleTitle() As Integer
+    Public Property ModuleTitle() As String
         Get
-            ' CInt raises an InvalidCastException when the stored text is not numeric.
-            Return CInt(_moduleTitle)
+            Return _moduleTitle
         End Get
-        Set(ByVal Value As Integer)
-            _moduleTitle = CStr(Value)
+        Set(ByVal Value As String)
+            _moduleTitle = Value
         End Set
     End Property
 

@@ -44,6 +44,16 @@ Public Class FHP
             _hpText = Value
         End Set
     End Property
+
+    Private _PortalID As Integer
+    Public Property PortalID() As Integer
+        Get
+            Return _PortalID
+        End Get
+        Set(ByVal Value As Integer)
+            _PortalID = Value
+        End Set
+    End Property
 End Class
 
 Public Class FHPController

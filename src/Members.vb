@@ -1319,6 +1319,7 @@ Public Class Faqs
     Private _lastUpdatedDate As DateTime
     Private _lastApprovedBy As Integer
     Private _lastApprovedDate As DateTime
+    Private _sentBy As Integer
 
 #End Region
 
@@ -1351,11 +1352,11 @@ Public Class Faqs
         End Set
     End Property
 
-    Public Property isApproved() As Integer
+    Public Property isApproved() As Boolean
         Get
             Return _isApproved
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As Boolean)
             _isApproved = Value
         End Set
     End Property
@@ -1429,6 +1430,15 @@ Public Class Faqs
         End Get
         Set(ByVal Value As DateTime)
             _lastApprovedDate = Value
+        End Set
+    End Property
+
+    Public Property sentBy() As Integer
+        Get
+            Return _sentBy
+        End Get
+        Set(ByVal Value As Integer)
+            _sentBy = Value
         End Set
     End Property
 

@@ -432,3 +432,82 @@ CREATE PROCEDURE _CYTEREL_marketing_version_GetAllWithTypeName(p_TypeID INT)
 CREATE PROCEDURE _CYTEREL_marketing_header_GetHeadersWithMemberName()
   SELECT h.*, m.displayname AS MemberName FROM CYTEREL_Marketing_Header h
   LEFT JOIN CYTEREL_Members m ON m.memberID = h.MemberID;
+
+CREATE TABLE CYTEREL_Content (
+  ModuleID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  currentContent TEXT,
+  newContent TEXT,
+  currentTeaser TEXT,
+  newTeaser TEXT,
+  needsApproval BOOLEAN,
+  notes TEXT,
+  submittedByID INT,
+  submittedByDate DATETIME,
+  updatedByID INT,
+  updatedByDate DATETIME,
+  approvedByID INT,
+  approvedByDate DATETIME
+);
+
+CREATE TABLE CYTEREL_Faqs (
+  faqID INT AUTO_INCREMENT PRIMARY KEY,
+  ModuleID INT,
+  PortalID INT,
+  isApproved BOOLEAN,
+  Question TEXT,
+  Answer TEXT,
+  newQuestion TEXT,
+  newAnswer TEXT,
+  lastUpdatedBy INT,
+  lastUpdatedDate DATETIME,
+  lastApprovedBy INT,
+  lastApprovedDate DATETIME,
+  sentBy INT
+);
+
+CREATE TABLE CYTEREL_FHP (
+  fhpID INT AUTO_INCREMENT PRIMARY KEY,
+  hpTitle TEXT,
+  hpText TEXT,
+  PortalID INT
+);
+
+-- Copies the source portal's content as new rows of the destination portal.
+CREATE PROCEDURE _CYTEREL_content_CopyContent(p_SourcePortalID INT, p_DestinationPortalID INT)
+  INSERT INTO CYTEREL_Content (PortalID, currentContent, newContent, currentTeaser, newTeaser, needsApproval, notes,
+                               submittedByID, submittedByDate, updatedByID, updatedByDate, approvedByID, approvedByDate)
+  SELECT p_DestinationPortalID, currentContent, newContent, currentTeaser, newTeaser, needsApproval, notes,
+         submittedByID, submittedByDate, updatedByID, updatedByDate, approvedByID, approvedByDate
+  FROM CYTEREL_Content WHERE PortalID = p_SourcePortalID;
+
+CREATE PROCEDURE _CYTEREL_content_DeleteAllContent(p_PortalID INT)
+  DELETE FROM CYTEREL_Content WHERE PortalID = p_PortalID;
+
+-- Sets the portal's setting 'State', replacing an earlier one.
+CREATE PROCEDURE _CYTEREL_content_SetStateSettings(p_PortalID INT, p_State TEXT)
+  REPLACE INTO PortalSettings (PortalID, SettingName, SettingValue) VALUES (p_PortalID, 'State', p_State);
+
+CREATE PROCEDURE _CYTEREL_content_GetModulesByPortal(p_PortalID INT)
+  SELECT * FROM Modules WHERE PortalID = p_PortalID;
+
+-- Copies the source portal's FAQs as new rows of the destination portal.
+CREATE PROCEDURE _CYTEREL_faqs_CopyFaqs(p_SourcePortalID INT, p_DestinationPortalID INT)
+  INSERT INTO CYTEREL_Faqs (ModuleID, PortalID, isApproved, Question, Answer, newQuestion, newAnswer,
+                            lastUpdatedBy, lastUpdatedDate, lastApprovedBy, lastApprovedDate, sentBy)
+  SELECT ModuleID, p_DestinationPortalID, isApproved, Question, Answer, newQuestion, newAnswer,
+         lastUpdatedBy, lastUpdatedDate, lastApprovedBy, lastApprovedDate, sentBy
+  FROM CYTEREL_Faqs WHERE PortalID = p_SourcePortalID;
+
+-- The portal's modules that hold FAQs.
+CREATE PROCEDURE _CYTEREL_faqs_GetModulesByPortalID(p_PortalID INT)
+  SELECT m.ModuleID, m.ModuleDefID, m.ModuleTitle, m.PortalID FROM Modules m
+  WHERE m.PortalID = p_PortalID AND EXISTS (SELECT 1 FROM CYTEREL_Faqs f WHERE f.ModuleID = m.ModuleID);
+
+-- Copies the source portal's links as new rows of the destination portal.
+CREATE PROCEDURE _CYTEREL_links_CopyLinks(p_sourcePortalID INT, p_destinationPortalID INT)
+  INSERT INTO CYTEREL_Links (ModuleID, PortalID, linkCategoryID, isApproved, linkTitle, linkURL, newTitle, newULR,
+                             lastUpdatedBy, lastUpdatedDate, lastApprovedBy, lastApprovedDate)
+  SELECT ModuleID, p_destinationPortalID, linkCategoryID, isApproved, linkTitle, linkURL, newTitle, newULR,
+         lastUpdatedBy, lastUpdatedDate, lastApprovedBy, lastApprovedDate
+  FROM CYTEREL_Links WHERE PortalID = p_sourcePortalID;

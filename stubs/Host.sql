@@ -38,3 +38,11 @@ CREATE TABLE Modules (
   EndDate DATETIME,
   PortalID INT
 );
+
+-- DotNetNuke's portal settings: one value per portal and name.
+CREATE TABLE PortalSettings (
+  PortalID INT,
+  SettingName VARCHAR(50),
+  SettingValue TEXT,
+  PRIMARY KEY (PortalID, SettingName)
+);

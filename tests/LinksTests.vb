@@ -49,4 +49,17 @@ Public Class LinksTests
         Assert.Empty(controller.GetLinksByPortal(portal))
     End Sub
 
+    <Fact>
+    Public Sub LinksAreCopied()
+        Dim controller As New LinksController()
+        Dim source = NewId(), destination = NewId()
+        Dim link As New Links With {.PortalID = source, .linkTitle = "Home", .linkURL = "http://localhost/", .isApproved = True}
+        controller.CreateLinks(link)
+        controller.CopyLinks(source, destination)
+        Dim copy = controller.GetLinksByPortal(destination).Single()
+        Assert.Equal("Home", copy.linkTitle)
+        Assert.NotEqual(link.linkID, copy.linkID)
+        Assert.Equal({link.linkID}, controller.GetLinksByPortal(source).Select(Function(l) l.linkID))
+    End Sub
+
 End Class
