@@ -18,10 +18,10 @@ Public Class GetAQuoteController
         End Using
     End Function
 
-    Public Function GetGetAQuoteByQuoteID(ByVal _quoteID As Boolean) As GetAQuote
+    Public Function GetGetAQuoteByQuoteID(ByVal _quoteID As Integer) As GetAQuote
         Using ctx As IDataContext = DataContext.Instance()
             Dim rep = ctx.GetRepository(Of GetAQuote)()
-            Return rep.Get(_quoteID)
+            Return rep.GetById(_quoteID)
         End Using
     End Function
 

@@ -12,10 +12,10 @@ Public Class NewsLetterController
         End Using
     End Function
 
-    Public Function GetNewsLetterByNewsLetterID(ByVal _newsletterID As Boolean) As Newsletter
+    Public Function GetNewsLetterByNewsLetterID(ByVal _newsletterID As Integer) As Newsletter
         Using ctx As IDataContext = DataContext.Instance()
             Dim rep As IRepository(Of Newsletter) = ctx.GetRepository(Of Newsletter)()
-            Return rep.GetById(Of Boolean)(_newsletterID)
+            Return rep.GetById(Of Integer)(_newsletterID)
         End Using
     End Function
     ''' <summary>

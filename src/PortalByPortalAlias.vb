@@ -24,12 +24,12 @@ Public Class PortalByPortalAlias
 
     Public Property PortalID As Integer
     Public Property PortalGroupID As Integer
-    Public Property PortalName As Integer
+    Public Property PortalName As String
         Get
-            Return CInt(_PortalName)
+            Return _PortalName
         End Get
-        Set(value As Integer)
-            _PortalName = CStr(value)
+        Set(value As String)
+            _PortalName = value
         End Set
     End Property
     Public Property LogoFile As String
@@ -75,12 +75,12 @@ Public Class PortalByPortalAlias
     Public Property DefaultLanguage As String
     Public Property TimezoneOffset As Integer
     Public Property AdminTabId As Integer
-    Public Property HomeDirectory As Integer
+    Public Property HomeDirectory As String
         Get
-            Return CInt(_HomeDirectory)
+            Return _HomeDirectory
         End Get
-        Set(value As Integer)
-            _HomeDirectory = CStr(value)
+        Set(value As String)
+            _HomeDirectory = value
         End Set
     End Property
     Public Property SplashTabId As Integer
@@ -96,12 +96,12 @@ Public Class PortalByPortalAlias
     Public Property CreatedOnDate As Nullable(Of DateTime)
     Public Property LastModifiedByUserID As Integer
     Public Property LastModifiedOnDate As Nullable(Of DateTime)
-    Public Property CultureCode As Integer
+    Public Property CultureCode As String
         Get
-            Return CInt(_CultureCode)
+            Return _CultureCode
         End Get
-        Set(value As Integer)
-            _CultureCode = CStr(value)
+        Set(value As String)
+            _CultureCode = value
         End Set
     End Property
 End Class

@@ -158,19 +158,19 @@ Public Class Resources
             Me._dSource = value
         End Set
     End Property
-    Public Property displayCYTEREL As String
+    Public Property displayCYTEREL As Boolean
         Get
             Return Me._displayCYTEREL
         End Get
-        Set(value As String)
+        Set(value As Boolean)
             Me._displayCYTEREL = value
         End Set
     End Property
-    Public Property displayGPI As String
+    Public Property displayGPI As Boolean
         Get
             Return Me._displayGPI
         End Get
-        Set(value As String)
+        Set(value As Boolean)
             Me._displayGPI = value
         End Set
     End Property

@@ -511,3 +511,110 @@ CREATE PROCEDURE _CYTEREL_links_CopyLinks(p_sourcePortalID INT, p_destinationPor
   SELECT ModuleID, p_destinationPortalID, linkCategoryID, isApproved, linkTitle, linkURL, newTitle, newULR,
          lastUpdatedBy, lastUpdatedDate, lastApprovedBy, lastApprovedDate
   FROM CYTEREL_Links WHERE PortalID = p_sourcePortalID;
+
+CREATE TABLE CYTEREL_Alerts (
+  alertID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  UserID INT,
+  Archived BOOLEAN,
+  ArchivedBy INT,
+  AlertDate DATETIME,
+  Subject TEXT,
+  Body TEXT,
+  Type TEXT,
+  SentDate DATETIME,
+  SentBy INT
+);
+
+CREATE TABLE CYTEREL_Newsletter (
+  newsLetterID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  ModuleID INT,
+  isCYTEREL BOOLEAN,
+  newsletterTitle TEXT,
+  newsletterDescription TEXT,
+  newsletterDate DATETIME,
+  newsletterContent TEXT,
+  newsletterAContent TEXT,
+  newsLetterADate DATETIME,
+  newsletterAtitle TEXT,
+  newsLetterBContent TEXT,
+  newsLetterBDate DATETIME,
+  newsLetterBtitle TEXT,
+  newsLetterCContent TEXT,
+  newsLetterCDate DATETIME,
+  newsLetterCtitle TEXT,
+  newsLetterDContent TEXT,
+  newsLetterDDate DATETIME,
+  newsLetterDtitle TEXT,
+  newsUpdatedDate DATETIME,
+  newsUpdatedBy INT
+);
+
+CREATE TABLE CYTEREL_GetAQuote (
+  quoteID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  ModuleID INT,
+  name TEXT,
+  address TEXT,
+  city TEXT,
+  state TEXT,
+  zip TEXT,
+  email TEXT,
+  workphone TEXT,
+  homephone TEXT,
+  homestate TEXT,
+  comments TEXT,
+  ddate DATETIME
+);
+
+CREATE TABLE CYTEREL_Resources (
+  resourceID INT AUTO_INCREMENT PRIMARY KEY,
+  ModuleID INT,
+  categoryID INT,
+  PortalID INT,
+  Type TEXT,
+  Content TEXT,
+  Title TEXT,
+  Description TEXT,
+  FileName TEXT,
+  DateUpdated DATETIME,
+  UpdatedBy INT,
+  DateAdded DATETIME,
+  AddedBy INT,
+  dSource TEXT,
+  displayCYTEREL BOOLEAN,
+  displayGPI BOOLEAN
+);
+
+CREATE TABLE CYTEREL_Resources_Categories (
+  categoryID INT AUTO_INCREMENT PRIMARY KEY,
+  PortalID INT,
+  ModuleID INT,
+  parentCategory INT,
+  categoryName TEXT,
+  dSource TEXT
+);
+
+-- Alerts to a user, from a sender, of a type (-1 or empty: any), with both users' display names, newest first.
+CREATE PROCEDURE _CYTEREL_alerts_GetAlerts(p_SentTo INT, p_SentFrom INT, p_Type TEXT)
+  SELECT a.*, t.DisplayName AS ToName, f.DisplayName AS FromName FROM CYTEREL_Alerts a
+  LEFT JOIN Users t ON t.UserID = a.UserID
+  LEFT JOIN Users f ON f.UserID = a.SentBy
+  WHERE (p_SentTo = -1 OR a.UserID = p_SentTo)
+    AND (p_SentFrom = -1 OR a.SentBy = p_SentFrom)
+    AND (NULLIF(p_Type, '') IS NULL OR a.Type = p_Type)
+  ORDER BY a.SentDate DESC, a.alertID DESC;
+
+-- The newsletters of that day whose isCYTEREL is '1' or '0'.
+CREATE PROCEDURE _CYTEREL_newsLetter_GetByDate(p_NewsletterDate DATETIME, p_IsCYTEREL VARCHAR(1))
+  SELECT * FROM CYTEREL_Newsletter
+  WHERE DATE(newsletterDate) = DATE(p_NewsletterDate) AND isCYTEREL = p_IsCYTEREL;
+
+-- The category's resources with these display flags ('1', '0', empty: any) whose title or description holds the text.
+CREATE PROCEDURE _CYTEREL_Resources_GetCurrentResources(p_CategoryID INT, p_DisplayCYTEREL VARCHAR(1), p_DisplayGPI VARCHAR(1), p_SearchText TEXT)
+  SELECT * FROM CYTEREL_Resources
+  WHERE categoryID = p_CategoryID
+    AND (NULLIF(p_DisplayCYTEREL, '') IS NULL OR displayCYTEREL = p_DisplayCYTEREL)
+    AND (NULLIF(p_DisplayGPI, '') IS NULL OR displayGPI = p_DisplayGPI)
+    AND (NULLIF(p_SearchText, '') IS NULL OR Title LIKE CONCAT('%', p_SearchText, '%') OR Description LIKE CONCAT('%', p_SearchText, '%'));
