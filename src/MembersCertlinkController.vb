@@ -18,7 +18,7 @@ Public Class MembersCertlink
     Private _effectiveDate As DateTime
     Private _title As String
     ''' <summary>
-    ''' Holds the Boolean behind the string-typed display property.
+    ''' Holds the Boolean behind the display property.
     ''' </summary>
     Private _display As Boolean
 
