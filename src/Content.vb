@@ -9,7 +9,7 @@ Imports System.Web.Caching
 ''' ModuleID is the primary key, so the table holds at most one row per module ID.
 ''' </summary>
 <TableName("CYTEREL_Content")> _
-<PrimaryKey("ModuleID", AutoIncrement:=True)> _
+<PrimaryKey("ModuleID", AutoIncrement:=False)> _
 <Cacheable("CYTEREL_Content", CacheItemPriority.Normal, 20)> _
 <Scope("PortalID")> _
 Public Class Content

@@ -68,7 +68,7 @@ Public Class GetAQuoteController
     ''' </summary>
     Public Sub DeleteGetAQuote(ByVal _quoteId As Integer, _portalId As Integer)
         Dim GetAQuoteItem = GetGetAQuote(_quoteId, _portalId)
-        DeleteGetAQuote(GetAQuoteItem)
+        If GetAQuoteItem IsNot Nothing Then DeleteGetAQuote(GetAQuoteItem)
     End Sub
 
     ''' <summary>

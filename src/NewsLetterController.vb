@@ -77,7 +77,7 @@ Public Class NewsLetterController
     ''' </summary>
     Public Sub DeleteNewsLetter(ByVal t As Integer, portalId As Integer)
         Dim newsletter As Newsletter = Me.GetNewsLetter(t, portalId)
-        Me.DeleteNewsLetter(newsletter)
+        If newsletter IsNot Nothing Then Me.DeleteNewsLetter(newsletter)
     End Sub
     Public Sub DeleteNewsLetterByNewsLetterID(ByVal _newsletterId As Integer)
         Dim newsLetter As Newsletter
@@ -85,7 +85,7 @@ Public Class NewsLetterController
         Using ctx As IDataContext = DataContext.Instance
             Dim rep As IRepository(Of Newsletter) = ctx.GetRepository(Of Newsletter)
             newsLetter = rep.GetById(Of Integer)(_newsletterId)
-            rep.Delete(newsLetter)
+            If newsLetter IsNot Nothing Then rep.Delete(newsLetter)
         End Using
     End Sub
     ''' <summary>

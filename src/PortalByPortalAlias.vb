@@ -18,7 +18,7 @@ Imports DotNetNuke.Data.PetaPoco
 <Scope("PortalID")>
 Public Class PortalByPortalAlias
     Private _PortalName As String
-    Private _HostFee As Integer
+    Private _HostFee As Decimal
     Private _HomeDirectory As String
     Private _CultureCode As String
 
@@ -44,15 +44,15 @@ Public Class PortalByPortalAlias
     Public Property AdministratorID As Integer
     Public Property Currency As String
     ''' <summary>
-    ''' The setter converts with CInt. Non-numeric text throws InvalidCastException, and "12.5"
-    ''' rounds to even, giving 12.
+    ''' The setter converts with CDec, which keeps a fee's fraction. Non-numeric text throws
+    ''' InvalidCastException.
     ''' </summary>
     Public Property HostFee As String
         Get
             Return CStr(_HostFee)
         End Get
         Set(value As String)
-            _HostFee = CInt(value)
+            _HostFee = CDec(value)
         End Set
     End Property
     Public Property HostSpace As Integer

@@ -59,7 +59,7 @@ Public Class ResourcesCategoriesController
     ''' </summary>
     Public Sub DeleteResourcesCategories(ByVal t As Integer, portalId As Integer)
         Dim resourcesCategories As ResourcesCategories = Me.GetResourcesCategories(t, portalId)
-        Me.DeleteResourcesCategories(resourcesCategories)
+        If resourcesCategories IsNot Nothing Then Me.DeleteResourcesCategories(resourcesCategories)
     End Sub
     Public Sub DeleteResourcesCategories(ByVal t As ResourcesCategories)
         Using ctx As IDataContext = DataContext.Instance

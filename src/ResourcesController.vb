@@ -18,7 +18,7 @@ Public Class ResourcesController
     Public Function GetResources(_resourceId As Integer, portalId As Integer) As Resources
 
         Using ctx As IDataContext = DataContext.Instance()
-            Return ctx.ExecuteQuery(Of Resources)(CommandType.Text, "WHERE ResourceID = @0", _resourceId).FirstOrDefault()
+            Return ctx.ExecuteQuery(Of Resources)(CommandType.Text, "WHERE ResourceID = @0 AND PortalID = @1", _resourceId, portalId).FirstOrDefault()
         End Using
     End Function
 
@@ -79,7 +79,7 @@ Public Class ResourcesController
     ''' </summary>
     Public Sub DeleteResources(ByVal t As Integer, portalId As Integer)
         Dim resources As Resources = Me.GetResources(t, portalId)
-        Me.DeleteResources(resources)
+        If resources IsNot Nothing Then Me.DeleteResources(resources)
     End Sub
     Public Sub DeleteResources(ByVal t As Resources)
         Using ctx As IDataContext = DataContext.Instance

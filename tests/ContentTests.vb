@@ -9,7 +9,7 @@ Public Class ContentTests
     End Class
 
     Private Function NewContent(portal As Integer, Optional needsApproval As Boolean = False) As Content
-        Dim content As New Content With {.PortalID = portal, .currentContent = "Welcome", .needsApproval = needsApproval, .submittedByDate = #1/1/2026#}
+        Dim content As New Content With {.ModuleID = NewId(), .PortalID = portal, .currentContent = "Welcome", .needsApproval = needsApproval, .submittedByDate = #1/1/2026#}
         _content.CreateContent(content)
         Return content
     End Function
@@ -32,6 +32,9 @@ Public Class ContentTests
         Dim portal = NewId()
         Dim content = NewContent(portal, needsApproval:=True)
         Dim other = NewContent(portal)
+        Dim moduleId = NewId()
+        _content.CreateContent(New Content With {.ModuleID = moduleId, .PortalID = portal, .currentContent = "Hours"})
+        Assert.Equal("Hours", _content.GetContentByModuleId(moduleId).currentContent)
 
         Assert.Contains(_content.GetContentsByNeedsApproval(True), Function(c) c.ModuleID = content.ModuleID)
         Assert.DoesNotContain(_content.GetContentsByNeedsApproval(True), Function(c) c.ModuleID = other.ModuleID)
@@ -42,11 +45,12 @@ Public Class ContentTests
         Assert.False(_content.GetContent(content.ModuleID).needsApproval)
         Assert.Equal(#2/1/2026#, _content.GetContentByModuleId(content.ModuleID).approvedByDate.Value)
         Assert.Single(_content.GetContentsByModuleId(content.ModuleID))
-        Assert.Equal(2, _content.GetContentsByPortalId(portal).Count())
+        Assert.Equal(3, _content.GetContentsByPortalId(portal).Count())
         Assert.Contains(_content.GetContents(), Function(c) c.ModuleID = other.ModuleID)
 
         _content.DeleteContent(content.ModuleID)
         _content.DeleteContent(other)
+        _content.DeleteContent(moduleId)
         Assert.Empty(_content.GetContentsByPortalId(portal))
     End Sub
 

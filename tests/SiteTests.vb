@@ -131,6 +131,9 @@ Public Class SiteTests
         Assert.Equal({other.resourceID}, _resources.GetResourcesByCategoryIDAndDisplayGPI(category, True).Select(Function(r) r.resourceID))
         Assert.Equal(3, _resources.GetResourcesByCategoryID(category).Count())
         Assert.Equal("Logo", _resources.GetResources(brand.resourceID, portal).Title)
+        Assert.Null(_resources.GetResources(brand.resourceID, portal + 1))
+        _resources.DeleteResources(other.resourceID, portal + 1)
+        Assert.NotNull(_resources.GetResourcesByResourcesID(other.resourceID))
         Assert.Contains(_resources.GetResourcesAll(), Function(r) r.resourceID = third.resourceID)
 
         third.displayGPI = True
