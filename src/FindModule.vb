@@ -10,7 +10,7 @@ Imports DotNetNuke.ComponentModel.DataAnnotations
 <TableName("FindModule")>
 <PrimaryKey("ModuleID", AutoIncrement:=True)>
 <Cacheable("FindModule", CacheItemPriority.Normal, 20)>
-<Scope("[PortalID]")>
+<Scope("PortalID")>
 Public Class FindModule
 #Region "Private Members"
 

@@ -91,7 +91,7 @@ Public Class MembersInfo
     ''' </summary>
     Private _SignedNonCompeteDate? As DateTime
     Private _DisplayOnWeb As Boolean
-    Private _SortPriority As Boolean
+    Private _SortPriority As Integer
     Private _insurance_proof As Boolean
     Private _insurance_titleorcarrier As String
     ''' <summary>
@@ -712,11 +712,11 @@ Public Class MembersInfo
         End Set
     End Property
 
-    Public Property SortPriority() As Boolean
+    Public Property SortPriority() As Integer
         Get
             Return _SortPriority
         End Get
-        Set(ByVal Value As Boolean)
+        Set(ByVal Value As Integer)
             _SortPriority = Value
         End Set
     End Property

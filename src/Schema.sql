@@ -88,7 +88,7 @@ CREATE TABLE CYTEREL_Members (
   SignedNonCompete BOOLEAN,
   SignedNonCompeteDate DATETIME,
   DisplayOnWeb BOOLEAN,
-  SortPriority BOOLEAN,
+  SortPriority INT,
   insurance_proof BOOLEAN,
   insurance_titleorcarrier TEXT,
   insurance_startdate DATETIME,

@@ -9,9 +9,9 @@ Public Class MembersTests
 
     <Fact>
     Public Sub MembersAreKept()
-        Dim member = NewMember(NewCompany(NewId()), Sub(m) m.SortPriority = True)
+        Dim member = NewMember(NewCompany(NewId()), Sub(m) m.SortPriority = 2)
         Assert.True(member.memberID > 0)
-        Assert.Equal(True, _members.GetMembersInfo(member.memberID).SortPriority)
+        Assert.Equal(2, _members.GetMembersInfo(member.memberID).SortPriority)
 
         member.displayname = "Ann Lee"
         _members.UpdateMembersInfo(member)
