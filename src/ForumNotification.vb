@@ -10,7 +10,7 @@ Imports DotNetNuke.ComponentModel.DataAnnotations
 <TableName("CYTERELForum_Notification")>
 <PrimaryKey("NotificationID", AutoIncrement:=True)>
 <Cacheable("CYTERELForumNotification", CacheItemPriority.Normal, 20)>
-<Scope("ThreadD")>
+<Scope("ThreadID")>
 Public Class ForumNotification
 #Region "Private Members"
 

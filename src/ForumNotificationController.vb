@@ -68,14 +68,14 @@ Public Class ForumNotificationController
         End Using
     End Sub
     ''' <summary>
-    ''' Update is tried first. Any exception it throws, whatever the cause, leads to an insert
-    ''' of the same object.
+    ''' Update is tried first. When no row has the key, it throws InvalidOperationException,
+    ''' which leads to an insert of the same object; any other failure goes to the caller.
     ''' </summary>
     Public Sub SaveForumNotification(ByVal t As ForumNotification)
         Try
 
             UpdateForumNotification(t)
-        Catch
+        Catch ex As InvalidOperationException
 
             CreateForumNotification(t)
         End Try
