@@ -39,12 +39,12 @@ Public Class FranchiseeChangesController
     End Sub
 
     ''' <summary>
-    ''' The row found by GetFranchiseeChangesByChangedID goes to Delete, including Nothing when
-    ''' no row matches.
+    ''' The row found by GetFranchiseeChangesByChangedID goes to Delete; when no row matches,
+    ''' nothing is deleted.
     ''' </summary>
     Public Sub DeleteFranchiseeChangesBychangedID(ByVal _FranchiseechangedID As Integer)
         Dim t As FranchiseeChanges = GetFranchiseeChangesByChangedID(_FranchiseechangedID)
-        DeleteFranchiseeChanges(t)
+        If t IsNot Nothing Then DeleteFranchiseeChanges(t)
     End Sub
     Public Sub UpdateFranchiseeChanges(ByVal t As FranchiseeChanges)
         Using db As IDataContext = DataContext.Instance()

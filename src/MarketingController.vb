@@ -48,11 +48,11 @@ Public Class MarketingController
     End Sub
 
     ''' <summary>
-    ''' Whatever the lookup returns goes to Delete, including Nothing when no row has that ID.
+    ''' The row the lookup returns goes to Delete; when no row has that ID, nothing is deleted.
     ''' </summary>
     Public Sub DeleteMarketingByMarketingID(ByVal _MarketingID As Integer)
         Dim t As Marketing = GetMarketingByMarketingID(_MarketingID)
-        DeleteMarketing(t)
+        If t IsNot Nothing Then DeleteMarketing(t)
     End Sub
 
     Public Sub UpdateMarketing(ByVal t As Marketing)

@@ -85,7 +85,7 @@ Public Class MarketingHeaderController
     ''' </summary>
     Public Sub DeleteMarketingHeaderByMarketingHeaderID(_MarketingHeaderID As Integer)
         Dim MarketingHeader = GetMarketingHeaderByHeaderID(_MarketingHeaderID)
-        DeleteMarketingHeader(MarketingHeader)
+        If MarketingHeader IsNot Nothing Then DeleteMarketingHeader(MarketingHeader)
     End Sub
 
     ''' <summary>

@@ -49,14 +49,14 @@ Public Class MarketingTypeController
     End Sub
 
     ''' <summary>
-    ''' The lookup and the delete share one context and one repository. An unknown ID passes
-    ''' Nothing to Delete.
+    ''' The lookup and the delete share one context and one repository. An unknown ID deletes
+    ''' nothing.
     ''' </summary>
     Public Sub DeleteMarketingTypeByMarketingTypeID(ByVal _MarketingTypeID As Integer)
         Using db As IDataContext = DataContext.Instance()
             Dim myMarketingTypeRepo As IRepository(Of MarketingType) = db.GetRepository(Of MarketingType)
             Dim t As MarketingType = myMarketingTypeRepo.Get(Of Integer)(_MarketingTypeID).FirstOrDefault()
-            myMarketingTypeRepo.Delete(t)
+            If t IsNot Nothing Then myMarketingTypeRepo.Delete(t)
         End Using
     End Sub
 

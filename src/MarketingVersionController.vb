@@ -71,13 +71,13 @@ Public Class MarketingVersionController
 
     ''' <summary>
     ''' The lookup uses GetById on the key, and the result is deleted in the same context. An
-    ''' unknown ID passes Nothing to Delete.
+    ''' unknown ID deletes nothing.
     ''' </summary>
     Public Sub DeleteMarketingVersionByMarketingVersionID(ByVal _MarketingVersionID As Integer)
         Using db As IDataContext = DataContext.Instance()
             Dim myMarketingVersionRepo As IRepository(Of MarketingVersion) = db.GetRepository(Of MarketingVersion)
             Dim t As MarketingVersion = myMarketingVersionRepo.GetById(Of Integer)(_MarketingVersionID)
-            myMarketingVersionRepo.Delete(t)
+            If t IsNot Nothing Then myMarketingVersionRepo.Delete(t)
         End Using
     End Sub
 
