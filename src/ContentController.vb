@@ -94,7 +94,7 @@ Public Class ContentController
     End Function
 
     Public Sub CopyContent(_sourcePortalID As Integer, _destinationPortalId As Integer)
-        Using DataContext As IDataContext = DotNetNuke.Data.DataContext.Instance()
+        Using ctx As IDataContext = DataContext.Instance()
 
             ' In VB the array bound is the upper index, so args(1) holds two parameters.
             Dim args(1) As Object
@@ -103,19 +103,19 @@ Public Class ContentController
             args(1) = New SqlParameter("@DestinationPortalID", CType(_destinationPortalId, Integer))
             ' Any result set the procedure returns is mapped to Content and thrown away. The
             ' call is only made for its effect.
-            DataContext.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_CopyContent", args)
+            ctx.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_CopyContent", args)
         End Using
     End Sub
 
     Public Sub SetStateSettings(_portalId As Integer, _State As String)
-        Using DataContext As IDataContext = DotNetNuke.Data.DataContext.Instance()
+        Using ctx As IDataContext = DataContext.Instance()
 
             Dim args(1) As Object
             args(0) = New SqlParameter("@PortalID", CType(_portalId, Integer))
             ' The State value is passed as typed. Any check on it happens inside the
             ' procedure.
             args(1) = New SqlParameter("@State", CType(_State, String))
-            DataContext.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_SetStateSettings", args)
+            ctx.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_SetStateSettings", args)
         End Using
     End Sub
 
@@ -147,11 +147,11 @@ Public Class ContentController
     ''' confirmation or keeps a copy.
     ''' </summary>
     Public Sub DeleteAllContent(_portalId As Integer)
-        Using DataContext As IDataContext = DotNetNuke.Data.DataContext.Instance()
+        Using ctx As IDataContext = DataContext.Instance()
             ' args(0) gives a single-element array for the one parameter.
             Dim args(0) As Object
             args(0) = New SqlParameter("@PortalID", CType(_portalId, Integer))
-            DataContext.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_DeleteAllContent", args)
+            ctx.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_DeleteAllContent", args)
         End Using
     End Sub
 

@@ -58,10 +58,10 @@ End Class
 
 Public Class FHPController
 
-    Public Function GetFHPByFHPID(ByVal _fhpIdID As Integer) As FHP
+    Public Function GetFHPByFHPID(ByVal _fhpId As Integer) As FHP
         Using ctx As IDataContext = DataContext.Instance()
             Dim rep = ctx.GetRepository(Of FHP)()
-            Return rep.GetById(_fhpIdID)
+            Return rep.GetById(_fhpId)
         End Using
     End Function
 
@@ -110,11 +110,11 @@ Public Class FHPController
     ''' Does the lookup and the delete in one context. The Finally block disposes that context
     ''' even when Delete throws, just as a Using block would.
     ''' </summary>
-    Public Sub DeleteFHPByFHPID(ByVal _newsletterId As Integer)
+    Public Sub DeleteFHPByFHPID(ByVal _fhpId As Integer)
         Dim ctx As IDataContext = DataContext.Instance()
         Try
             Dim rep = ctx.GetRepository(Of FHP)
-            Dim FHP = rep.GetById(_newsletterId)
+            Dim FHP = rep.GetById(_fhpId)
             rep.Delete(FHP)
         Finally
             If ctx IsNot Nothing Then

@@ -12,11 +12,11 @@ Imports System.Data
 ''' Each call uses its own short-lived data context.
 ''' </summary>
 Public Class ForumGroupsController
-    Public Function GetForumGroups(_groupsID As Integer) As ForumGroups
+    Public Function GetForumGroups(_groupID As Integer) As ForumGroups
         Using db As IDataContext = DataContext.Instance()
             ' The bare WHERE clause is completed into a SELECT over the mapped table. The
             ' first match is returned, or Nothing when none exists.
-            Dim t As ForumGroups = db.ExecuteQuery(Of ForumGroups)(CommandType.Text, "WHERE GroupID = @0", _groupsID).FirstOrDefault()
+            Dim t As ForumGroups = db.ExecuteQuery(Of ForumGroups)(CommandType.Text, "WHERE GroupID = @0", _groupID).FirstOrDefault()
             Return t
         End Using
 

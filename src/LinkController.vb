@@ -134,15 +134,15 @@ Public Class LinksController
     ''' decided by the stored procedure.
     ''' </summary>
     Public Sub CopyLinks(_sourcePortalID As Integer, _destinationPortalID As Integer)
-        Using DataContext As IDataContext = DotNetNuke.Data.DataContext.Instance()
+        Using ctx As IDataContext = DataContext.Instance()
 
-            Dim Linksrepository = DataContext.GetRepository(Of Links)()
+            Dim Linksrepository = ctx.GetRepository(Of Links)()
             Dim args(1) As Object
             ' These parameter names are lowercase, unlike those in CopyContent. They must
             ' match what _CYTEREL_links_CopyLinks declares.
             args(0) = New SqlParameter("@sourcePortalID", CType(_sourcePortalID, Integer))
             args(1) = New SqlParameter("@destinationPortalID", CType(_destinationPortalID, Integer))
-            DataContext.ExecuteQuery(Of Links)(CommandType.StoredProcedure, "_CYTEREL_links_CopyLinks", args)
+            ctx.ExecuteQuery(Of Links)(CommandType.StoredProcedure, "_CYTEREL_links_CopyLinks", args)
         End Using
     End Sub
 

@@ -1078,8 +1078,8 @@ Public Class MembersInfoController
         End Using
     End Sub
 
-    Public Sub DeleteMembersInfo(ByVal t As Integer)
-        Dim mem = GetMembersInfo(t)
+    Public Sub DeleteMembersInfo(ByVal _memberId As Integer)
+        Dim mem = GetMembersInfo(_memberId)
         DeleteMembersInfo(mem)
     End Sub
 
@@ -1266,8 +1266,8 @@ Public Class MembersNotesController
     ''' Loads the note first because the overload below deletes by object. The lookup and the
     ''' delete run in two separate contexts.
     ''' </summary>
-    Public Sub DeleteMembersNotes(ByVal t As Integer)
-        Dim mem = GetMembersNotesByNoteID(t)
+    Public Sub DeleteMembersNotes(ByVal _noteId As Integer)
+        Dim mem = GetMembersNotesByNoteID(_noteId)
         DeleteMembersNotes(mem)
     End Sub
 

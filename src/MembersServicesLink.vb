@@ -117,11 +117,10 @@ Public Class MembersServicesLinkController
      End Sub
 
      ''' <summary>
-     ''' Here t is the link ID, not an entity. The lookup and the delete run in separate
-     ''' contexts.
+     ''' The lookup and the delete run in separate contexts.
      ''' </summary>
-     Public Sub DeleteMembersServicesLinkByServicesLinkID(ByVal t As Integer)
-          Dim Link = GetMembersServicesLink(t)
+     Public Sub DeleteMembersServicesLinkByServicesLinkID(ByVal _ServicesLinkID As Integer)
+          Dim Link = GetMembersServicesLink(_ServicesLinkID)
           DeleteMembersServicesLink(Link)
      End Sub
 

@@ -75,8 +75,8 @@ Public Class NewsLetterController
     ''' <summary>
     ''' Uses the portal-checked lookup, so only a row in portalId is found to delete.
     ''' </summary>
-    Public Sub DeleteNewsLetter(ByVal t As Integer, portalId As Integer)
-        Dim newsletter As Newsletter = Me.GetNewsLetter(t, portalId)
+    Public Sub DeleteNewsLetter(ByVal _newsletterID As Integer, portalId As Integer)
+        Dim newsletter As Newsletter = Me.GetNewsLetter(_newsletterID, portalId)
         If newsletter IsNot Nothing Then Me.DeleteNewsLetter(newsletter)
     End Sub
     Public Sub DeleteNewsLetterByNewsLetterID(ByVal _newsletterId As Integer)

@@ -112,13 +112,13 @@ Public Class GetPortalAliasArrayByPortalIDController
     ''' an int parameter.
     ''' </summary>
     Public Function GetPortalAliasArrayByPortalID(_portalid As Object) As IEnumerable(Of PortalByPortalAlias)
-        Dim dr As IEnumerable(Of PortalByPortalAlias)
+        Dim portals As IEnumerable(Of PortalByPortalAlias)
         Using dc As DotNetNuke.Data.IDataContext = DotNetNuke.Data.DataContext.Instance
-            dr = dc.ExecuteQuery(Of PortalByPortalAlias)(System.Data.CommandType.StoredProcedure, "GetPortalByPortalAliasID", New SqlClient.SqlParameter("@PortalId", _portalid))
+            portals = dc.ExecuteQuery(Of PortalByPortalAlias)(System.Data.CommandType.StoredProcedure, "GetPortalByPortalAliasID", New SqlClient.SqlParameter("@PortalId", _portalid))
         End Using
-        ' Dr is assigned inside the Using block and returned after it. The data context is
-        ' therefore already disposed when the caller enumerates the result.
-        Return dr
+        ' The portals are assigned inside the Using block and returned after it. The data context
+        ' is therefore already disposed when the caller enumerates the result.
+        Return portals
     End Function
 
 End Class

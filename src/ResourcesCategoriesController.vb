@@ -57,8 +57,8 @@ Public Class ResourcesCategoriesController
     ''' <summary>
     ''' Goes through the portal-checked lookup above, then deletes the entity it returned.
     ''' </summary>
-    Public Sub DeleteResourcesCategories(ByVal t As Integer, portalId As Integer)
-        Dim resourcesCategories As ResourcesCategories = Me.GetResourcesCategories(t, portalId)
+    Public Sub DeleteResourcesCategories(ByVal _categoryId As Integer, portalId As Integer)
+        Dim resourcesCategories As ResourcesCategories = Me.GetResourcesCategories(_categoryId, portalId)
         If resourcesCategories IsNot Nothing Then Me.DeleteResourcesCategories(resourcesCategories)
     End Sub
     Public Sub DeleteResourcesCategories(ByVal t As ResourcesCategories)

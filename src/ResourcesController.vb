@@ -77,8 +77,8 @@ Public Class ResourcesController
     ''' <summary>
     ''' Looks the row up by ID first because the repository Delete takes the whole entity.
     ''' </summary>
-    Public Sub DeleteResources(ByVal t As Integer, portalId As Integer)
-        Dim resources As Resources = Me.GetResources(t, portalId)
+    Public Sub DeleteResources(ByVal _resourceId As Integer, portalId As Integer)
+        Dim resources As Resources = Me.GetResources(_resourceId, portalId)
         If resources IsNot Nothing Then Me.DeleteResources(resources)
     End Sub
     Public Sub DeleteResources(ByVal t As Resources)
