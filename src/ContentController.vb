@@ -99,8 +99,8 @@ Public Class ContentController
             ' In VB the array bound is the upper index, so args(1) holds two parameters.
             Dim args(1) As Object
             ' The SqlParameter names must match the names the stored procedure declares.
-            args(0) = New SqlParameter("@SourcePortalID", CType(_sourcePortalID, Integer))
-            args(1) = New SqlParameter("@DestinationPortalID", CType(_destinationPortalId, Integer))
+            args(0) = New SqlParameter("@SourcePortalID", _sourcePortalID)
+            args(1) = New SqlParameter("@DestinationPortalID", _destinationPortalId)
             ' Any result set the procedure returns is mapped to Content and thrown away. The
             ' call is only made for its effect.
             ctx.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_CopyContent", args)
@@ -111,10 +111,10 @@ Public Class ContentController
         Using ctx As IDataContext = DataContext.Instance()
 
             Dim args(1) As Object
-            args(0) = New SqlParameter("@PortalID", CType(_portalId, Integer))
+            args(0) = New SqlParameter("@PortalID", _portalId)
             ' The State value is passed as typed. Any check on it happens inside the
             ' procedure.
-            args(1) = New SqlParameter("@State", CType(_State, String))
+            args(1) = New SqlParameter("@State", _State)
             ctx.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_SetStateSettings", args)
         End Using
     End Sub
@@ -150,7 +150,7 @@ Public Class ContentController
         Using ctx As IDataContext = DataContext.Instance()
             ' args(0) gives a single-element array for the one parameter.
             Dim args(0) As Object
-            args(0) = New SqlParameter("@PortalID", CType(_portalId, Integer))
+            args(0) = New SqlParameter("@PortalID", _portalId)
             ctx.ExecuteQuery(Of Content)(CommandType.StoredProcedure, "_CYTEREL_content_DeleteAllContent", args)
         End Using
     End Sub

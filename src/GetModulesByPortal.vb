@@ -16,16 +16,16 @@ Imports DotNetNuke.Data
 <Cacheable("ModulesByPortal", CacheItemPriority.Normal, 20)> _
 <Scope("ModuleID")> _
 Public Class GetModulesByPortal
-    Private _ModuleDefID As String
+    Private _ModuleDefID As Integer
     Private _ModuleTitle As Object 'leave as an object cause it can be null
 
     Public Property ModuleID As Integer
     Public Property ModuleDefID As Integer
         Get
-            Return CInt(_ModuleDefID)
+            Return _ModuleDefID
         End Get
         Set(value As Integer)
-            _ModuleDefID = CStr(value)
+            _ModuleDefID = value
         End Set
     End Property
     Public Property ModuleTitle As String

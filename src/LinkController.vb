@@ -140,8 +140,8 @@ Public Class LinksController
             Dim args(1) As Object
             ' These parameter names are lowercase, unlike those in CopyContent. They must
             ' match what _CYTEREL_links_CopyLinks declares.
-            args(0) = New SqlParameter("@sourcePortalID", CType(_sourcePortalID, Integer))
-            args(1) = New SqlParameter("@destinationPortalID", CType(_destinationPortalID, Integer))
+            args(0) = New SqlParameter("@sourcePortalID", _sourcePortalID)
+            args(1) = New SqlParameter("@destinationPortalID", _destinationPortalID)
             ctx.ExecuteQuery(Of Links)(CommandType.StoredProcedure, "_CYTEREL_links_CopyLinks", args)
         End Using
     End Sub

@@ -11,7 +11,7 @@ Public Class Utilities
     Public Function ArrayListToDataTable(ByVal _arrayList As ArrayList) As DataTable
         Dim dt As New DataTable()
         ' The column is typed as Object, so items of any type are stored as they are.
-        dt.Columns.Add("NAME", System.Type.GetType("System.Object"))
+        dt.Columns.Add("NAME", GetType(Object))
 
         For Each str As Object In _arrayList
             Dim dr As DataRow = dt.NewRow()
