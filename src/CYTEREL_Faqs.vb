@@ -85,8 +85,7 @@ Public Class FaqsController
             Dim rep As IRepository(Of Faqs) = ctx.GetRepository(Of Faqs)()
             ' Looks up the row by its mapped primary key. Returns Nothing when no row has this
             ' ID.
-            Dim tbl As Faqs = rep.GetById(Of Integer)(_faqId)
-            _Faqs = tbl
+            _Faqs = rep.GetById(Of Integer)(_faqId)
         End Using
         Return _Faqs
     End Function
@@ -98,8 +97,7 @@ Public Class FaqsController
             ' The query starts at WHERE, and the data layer builds the SELECT from the mapping
             ' of Faqs. @0 and @1 bind to the arguments by position. Returns Nothing unless a
             ' row matches both the ID and the site.
-            Dim tbl As Faqs = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE FaqId = @0 AND PortalID = @1", _faqId, _portalId).FirstOrDefault()
-            _Faqs = tbl
+            _Faqs = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE FaqId = @0 AND PortalID = @1", _faqId, _portalId).FirstOrDefault()
         End Using
 
         Return _Faqs
@@ -134,16 +132,13 @@ Public Class FaqsController
         Using ctx As IDataContext = DataContext.Instance()
             ' Only the first matching row is returned, and the order is not defined. Returns
             ' Nothing when none match.
-            Dim tbl As Faqs = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE sentBy = @0", _sentBy).FirstOrDefault()
-            _Faqs = tbl
+            _Faqs = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE sentBy = @0", _sentBy).FirstOrDefault()
         End Using
         Return _Faqs
     End Function
 
     Public Sub CopyFaqs(ByVal _sourcePortal As Integer, ByVal _destinationPortalId As Integer)
         Using ctx As IDataContext = DataContext.Instance()
-            Dim rep As IRepository(Of Faqs) = ctx.GetRepository(Of Faqs)()
-
             ' The declared bound is 1, so the array holds two parameters at indexes 0 and 1.
             Dim Params(1) As Object
             Params(0) = New SqlParameter("@SourcePortalID", _sourcePortal)
@@ -158,8 +153,6 @@ Public Class FaqsController
     Public Function GetModulesByPortalID(ByVal _PortalID As Integer) As IEnumerable(Of Faqs1)
         Dim tbl As IEnumerable(Of Faqs1)
         Using ctx As IDataContext = DataContext.Instance()
-            Dim rep As IRepository(Of Faqs1) = ctx.GetRepository(Of Faqs1)()
-
             ' The declared bound is 0, so the array holds only the PortalID parameter.
             Dim Params(0) As Object
             Params(0) = New SqlParameter("@PortalID", _PortalID)

@@ -27,8 +27,7 @@ Public Class ForumForumsController
     ''' </summary>
     Public Function GetForumForumsByGroupID(_groupID As Integer) As IEnumerable(Of ForumForums)
         Using db As IDataContext = DataContext.Instance()
-            Dim t As IEnumerable(Of ForumForums) = db.ExecuteQuery(Of ForumForums)(CommandType.Text, "WHERE GroupID = @0", _groupID)
-            Return t
+            Return db.ExecuteQuery(Of ForumForums)(CommandType.Text, "WHERE GroupID = @0", _groupID)
         End Using
 
     End Function

@@ -16,8 +16,7 @@ Public Class ForumGroupsController
         Using db As IDataContext = DataContext.Instance()
             ' The bare WHERE clause is completed into a SELECT over the mapped table. The
             ' first match is returned, or Nothing when none exists.
-            Dim t As ForumGroups = db.ExecuteQuery(Of ForumGroups)(CommandType.Text, "WHERE GroupID = @0", _groupID).FirstOrDefault()
-            Return t
+            Return db.ExecuteQuery(Of ForumGroups)(CommandType.Text, "WHERE GroupID = @0", _groupID).FirstOrDefault()
         End Using
 
     End Function

@@ -31,15 +31,13 @@ Public Class ForumNotificationController
     ''' </summary>
     Public Function GetForumNotificationByThreadIDUserID(_threadID As Integer, _userID As Integer) As IEnumerable(Of ForumNotification)
         Using db As IDataContext = DataContext.Instance()
-            Dim t As IEnumerable(Of ForumNotification) = db.ExecuteQuery(Of ForumNotification)(CommandType.Text, "WHERE threadID = @0 AND userID = @1", _threadID, _userID)
-            Return t
+            Return db.ExecuteQuery(Of ForumNotification)(CommandType.Text, "WHERE threadID = @0 AND userID = @1", _threadID, _userID)
         End Using
 
     End Function
     Public Function GetForumNotificationsByThreadID(_threadID As Integer) As IEnumerable(Of ForumNotification)
         Using db As IDataContext = DataContext.Instance()
-            Dim t As IEnumerable(Of ForumNotification) = db.ExecuteQuery(Of ForumNotification)(CommandType.Text, "WHERE threadID = @0 ", _threadID)
-            Return t
+            Return db.ExecuteQuery(Of ForumNotification)(CommandType.Text, "WHERE threadID = @0 ", _threadID)
         End Using
 
     End Function

@@ -30,14 +30,12 @@ Public Class ForumReadController
     End Function
     Public Function GetForumReadByUserIDForumIDThreadID(ByVal _userID As Integer, ByVal _forumID As Integer, ByVal _threadID As Integer) As ForumRead
         Using db As IDataContext = DataContext.Instance()
-            Dim t As IEnumerable(Of ForumRead) = db.ExecuteQuery(Of ForumRead)(CommandType.Text, "WHERE UserID = @0 AND ForumID = @1 AND ThreadID = @2", _userID, _forumID, _threadID)
-            Return t.FirstOrDefault
+            Return db.ExecuteQuery(Of ForumRead)(CommandType.Text, "WHERE UserID = @0 AND ForumID = @1 AND ThreadID = @2", _userID, _forumID, _threadID).FirstOrDefault
         End Using
     End Function
     Public Function GetForumReadByUserIDForumID(ByVal _userID As Integer, ByVal _forumID As Integer) As IEnumerable(Of ForumRead)
         Using db As IDataContext = DataContext.Instance()
-            Dim t As IEnumerable(Of ForumRead) = db.ExecuteQuery(Of ForumRead)(CommandType.Text, "WHERE UserID = @0 AND ForumID = @1", _userID, _forumID)
-            Return t
+            Return db.ExecuteQuery(Of ForumRead)(CommandType.Text, "WHERE UserID = @0 AND ForumID = @1", _userID, _forumID)
         End Using
 
     End Function

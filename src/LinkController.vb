@@ -136,7 +136,6 @@ Public Class LinksController
     Public Sub CopyLinks(_sourcePortalID As Integer, _destinationPortalID As Integer)
         Using ctx As IDataContext = DataContext.Instance()
 
-            Dim Linksrepository = ctx.GetRepository(Of Links)()
             Dim args(1) As Object
             ' These parameter names are lowercase, unlike those in CopyContent. They must
             ' match what _CYTEREL_links_CopyLinks declares.

@@ -44,8 +44,7 @@ Public Class MarketingVersionController
 
     Public Function GetMarketingVersionByTypeIDActiveIsCYTEREL(ByVal _typeID As Integer, _isActive As Boolean, _isCYTEREL As Boolean) As IEnumerable(Of MarketingVersion)
         Using db As IDataContext = DataContext.Instance()
-            Dim t As IEnumerable(Of MarketingVersion) = db.ExecuteQuery(Of MarketingVersion)(CommandType.Text, "WHERE TypeID =  @0 AND Active = @1 AND IsCYTEREL = @2 ", _typeID, _isActive, _isCYTEREL)
-            Return t
+            Return db.ExecuteQuery(Of MarketingVersion)(CommandType.Text, "WHERE TypeID =  @0 AND Active = @1 AND IsCYTEREL = @2 ", _typeID, _isActive, _isCYTEREL)
         End Using
     End Function
 

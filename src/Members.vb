@@ -883,7 +883,6 @@ Public Class MembersInfoController
         Dim mem As IEnumerable(Of MembersInfo)
         Using ctx As IDataContext = DataContext.Instance
 
-            Dim rep = ctx.GetRepository(Of MembersInfo)()
             ' A text command that starts with WHERE gets the SELECT for the mapped CYTEREL_Members
             ' table put in front of it by the DAL2 query layer. @0 takes the first argument
             ' after the SQL. FirstOrDefault below gives Nothing when no row has this ID.
@@ -904,7 +903,6 @@ Public Class MembersInfoController
         End Using
     End Function
     Public Function GetMembersInfosByUserId(_userId As Integer) As IEnumerable(Of MembersInfo)
-        Dim args(0) As Object
         Using ctx As IDataContext = DataContext.Instance
             ' Returns a sequence rather than one member, so every row with this UserID comes
             ' back.
@@ -932,13 +930,11 @@ Public Class MembersInfoController
     End Function
     Public Function GetMembersInfosByIsAdmin(_isAdmin As Boolean) As IEnumerable(Of MembersInfo)
         Using ctx As IDataContext = DataContext.Instance
-            Dim rep = ctx.GetRepository(Of MembersInfo)()
             Return ctx.ExecuteQuery(Of MembersInfo)(CommandType.Text, "WHERE IsAdmin = @0", _isAdmin)
         End Using
     End Function
     Public Function GetMembersInfosByCompanyId(_companyId As Integer) As IEnumerable(Of MembersInfo)
         Using ctx As IDataContext = DataContext.Instance
-            Dim rep = ctx.GetRepository(Of MembersInfo)()
             ' @0 binds to _companyId, so only members of that one company are returned.
             Return ctx.ExecuteQuery(Of MembersInfo)(CommandType.Text, "WHERE CompanyId = @0", _companyId)
 
@@ -946,7 +942,6 @@ Public Class MembersInfoController
     End Function
     Public Function GetMembersInfosByCompanyIdDisplayOnWebIsActive(_companyId As Integer, _displayOnWeb As Boolean, _isActive As Boolean) As IEnumerable(Of MembersInfo)
         Using ctx As IDataContext = DataContext.Instance
-            Dim rep = ctx.GetRepository(Of MembersInfo)()
             ' Arguments bind to @0, @1 and @2 by position, so their order must follow the
             ' WHERE clause. The Boolean values are sent as bit.
             Return ctx.ExecuteQuery(Of MembersInfo)(CommandType.Text, "WHERE CompanyId = @0 AND DisplayOnWeb = @1 AND IsActive = @2", _companyId, _displayOnWeb, _isActive)
@@ -955,7 +950,6 @@ Public Class MembersInfoController
     End Function
     Public Function GetMembersInfosByWebImageApproved(_webImageApproved As Boolean) As IEnumerable(Of MembersInfo)
         Using ctx As IDataContext = DataContext.Instance
-            Dim rep = ctx.GetRepository(Of MembersInfo)()
             ' SQL Server LEN ignores trailing spaces and gives NULL for a NULL column. So rows
             ' whose webImage is NULL, empty or only spaces never match, whichever approval
             ' flag is asked for. For example, a value of three spaces has LEN 0 and is left

@@ -27,7 +27,6 @@ Public Class ResourcesCategoriesController
     ''' </summary>
     Public Function GetResourcesCategories(ByVal categoryId As Integer, ByVal portalId As Integer) As ResourcesCategories
         Using ctx As IDataContext = DataContext.Instance()
-            Dim repo As IRepository(Of ResourcesCategories) = ctx.GetRepository(Of ResourcesCategories)()
             Return ctx.ExecuteQuery(Of ResourcesCategories)(CommandType.Text, "WHERE CategoryId = @0 and PortalId = @1 ", categoryId, portalId).FirstOrDefault()
         End Using
     End Function
@@ -49,7 +48,6 @@ Public Class ResourcesCategoriesController
     End Function
     Public Function GetResourcesCategoriesByPortalID(ByVal _portalId As Integer) As IEnumerable(Of ResourcesCategories)
         Using ctx As IDataContext = DataContext.Instance()
-            Dim rep As IRepository(Of ResourcesCategories) = ctx.GetRepository(Of ResourcesCategories)()
             Return ctx.ExecuteQuery(Of ResourcesCategories)(CommandType.Text, "WHERE PortalId = @0", _portalId)
         End Using
     End Function
