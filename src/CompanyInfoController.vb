@@ -86,37 +86,37 @@ Public Class CompanyInfoController
     ''' disposes the context, so the sequence can still be used afterwards.
     ''' </summary>
     Public Function GetCompanyInfo() As IEnumerable(Of CompanyInfo)
-        Dim rep As IEnumerable(Of CompanyInfo)
+        Dim result As IEnumerable(Of CompanyInfo)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.GetRepository(Of CompanyInfo)().Get()
+            result = ctx.GetRepository(Of CompanyInfo)().Get()
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetCompanyInfo(_companyid As Integer, _portalId As Integer) As IEnumerable(Of CompanyInfo)
-        Dim rep As IEnumerable(Of CompanyInfo)
+        Dim result As IEnumerable(Of CompanyInfo)
 
         Using ctx As IDataContext = DataContext.Instance()
             ' A query that starts with WHERE is completed by DAL2 into a SELECT on the mapped
             ' table. @0 and @1 take the following arguments in order.
-            rep = ctx.ExecuteQuery(Of CompanyInfo)(CommandType.Text, "WHERE companyId = @0 AND portalId = @1", _companyid, _portalId)
+            result = ctx.ExecuteQuery(Of CompanyInfo)(CommandType.Text, "WHERE companyId = @0 AND portalId = @1", _companyid, _portalId)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetCompanyInfoByCompanyId(_companyId As Integer) As CompanyInfo
-        Dim rep As IEnumerable(Of CompanyInfo)
+        Dim result As IEnumerable(Of CompanyInfo)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of CompanyInfo)(CommandType.Text, "WHERE companyId = @0", _companyId)
+            result = ctx.ExecuteQuery(Of CompanyInfo)(CommandType.Text, "WHERE companyId = @0", _companyId)
         End Using
 
         ' FirstOrDefault gives Nothing when no company has this ID, so callers must check for
         ' it.
-        Return rep.FirstOrDefault()
+        Return result.FirstOrDefault()
     End Function
 
     ''' <summary>
@@ -128,11 +128,11 @@ Public Class CompanyInfoController
 
     Public Function GetCompanyInfosByPortal(_portalId As Integer) As IEnumerable(Of CompanyInfo)
 
-        Dim rep As IEnumerable(Of CompanyInfo)
+        Dim result As IEnumerable(Of CompanyInfo)
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of CompanyInfo)(CommandType.Text, "WHERE portalId = @0", _portalId)
+            result = ctx.ExecuteQuery(Of CompanyInfo)(CommandType.Text, "WHERE portalId = @0", _portalId)
         End Using
-        Return rep
+        Return result
     End Function
 
 

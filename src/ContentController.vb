@@ -26,44 +26,44 @@ Imports System.Linq
 Public Class ContentController
 
     Public Function GetContent(_contentId As Integer) As Content
-        Dim rep As Content
+        Dim result As Content
 
         Using ctx As IDataContext = DataContext.Instance()
             ' GetById returns Nothing when no row has this key.
-            rep = ctx.GetRepository(Of Content)().GetById(_contentId)
+            result = ctx.GetRepository(Of Content)().GetById(_contentId)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetContents() As IEnumerable(Of Content)
-        Dim rep As IEnumerable(Of Content)
+        Dim result As IEnumerable(Of Content)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.GetRepository(Of Content)().Get()
+            result = ctx.GetRepository(Of Content)().Get()
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetContentsByPortalId(_portalId As Integer) As IEnumerable(Of Content)
-        Dim rep As IEnumerable(Of Content)
+        Dim result As IEnumerable(Of Content)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE portalId = @0", _portalId)
+            result = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE portalId = @0", _portalId)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetContentsByModuleId(_moduleId As Integer) As IEnumerable(Of Content)
-        Dim rep As IEnumerable(Of Content)
+        Dim result As IEnumerable(Of Content)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE moduleId = @0", _moduleId)
+            result = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE moduleId = @0", _moduleId)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     ''' <summary>
@@ -71,26 +71,26 @@ Public Class ContentController
     ''' fixed when more than one matches.
     ''' </summary>
     Public Function GetContentByModuleId(_moduleId As Integer) As Content
-        Dim rep As IEnumerable(Of Content)
+        Dim result As IEnumerable(Of Content)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE moduleId = @0", _moduleId)
+            result = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE moduleId = @0", _moduleId)
         End Using
 
-        Return rep.FirstOrDefault()
+        Return result.FirstOrDefault()
     End Function
 
     ''' <summary>
     ''' Not limited to a portal or module. It returns matching content from every portal.
     ''' </summary>
     Public Function GetContentsByNeedsApproval(_needsApproval As Boolean) As IEnumerable(Of Content)
-        Dim rep As IEnumerable(Of Content)
+        Dim result As IEnumerable(Of Content)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE needsApproval = @0", _needsApproval)
+            result = ctx.ExecuteQuery(Of Content)(CommandType.Text, "WHERE needsApproval = @0", _needsApproval)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Sub CopyContent(_sourcePortalID As Integer, _destinationPortalId As Integer)
@@ -130,9 +130,9 @@ Public Class ContentController
 
     Public Sub DeleteContent(_contentId As Integer)
         ' The row is loaded first because the repository deletes by entity, not by key.
-        Dim rep As Content = GetContent(_contentId)
+        Dim t As Content = GetContent(_contentId)
 
-        DeleteContent(rep)
+        DeleteContent(t)
     End Sub
 
     Public Sub DeleteContent(t As Content)

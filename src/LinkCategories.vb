@@ -34,23 +34,23 @@ Public Class LinkCategoriesController
     ''' portal.
     ''' </summary>
     Public Function GetLinkCategoriesAll() As IEnumerable(Of LinkCategories)
-        Dim rep As IEnumerable(Of LinkCategories)
+        Dim result As IEnumerable(Of LinkCategories)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.GetRepository(Of LinkCategories)().Get()
+            result = ctx.GetRepository(Of LinkCategories)().Get()
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetLinkCategoriesByLinkCategoriesID(_linkCategoryID As Integer) As LinkCategories
-        Dim rep As LinkCategories
+        Dim result As LinkCategories
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.GetRepository(Of LinkCategories)().GetById(_linkCategoryID)
+            result = ctx.GetRepository(Of LinkCategories)().GetById(_linkCategoryID)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Sub CreateLinkCategories(t As LinkCategories)
@@ -70,8 +70,8 @@ Public Class LinkCategoriesController
 
     Public Sub DeleteLinkCategoriesByLinkCategoriesID(_LinkCategoriesID As Integer)
         ' Loads the category first because Delete takes an entity.
-        Dim rep As LinkCategories = GetLinkCategoriesByLinkCategoriesID(_LinkCategoriesID)
-        DeleteLinkCategories(rep)
+        Dim t As LinkCategories = GetLinkCategoriesByLinkCategoriesID(_LinkCategoriesID)
+        DeleteLinkCategories(t)
     End Sub
 
     Public Sub UpdateLinkCategories(t As LinkCategories)

@@ -50,59 +50,59 @@ End Class
 Public Class LinksController
 
     Public Function GetLinksAll() As IEnumerable(Of Links)
-        Dim rep As IEnumerable(Of Links)
+        Dim result As IEnumerable(Of Links)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.GetRepository(Of Links)().Get()
+            result = ctx.GetRepository(Of Links)().Get()
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetLinksByLinksID(_linkID As Integer) As Links
-        Dim rep As Links
+        Dim result As Links
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.GetRepository(Of Links).GetById(_linkID)
+            result = ctx.GetRepository(Of Links).GetById(_linkID)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     ''' <summary>
     ''' Filters by category and portal only, so both approved and unapproved links are returned.
     ''' </summary>
     Public Function GetLinks(_linkCategoryID As Integer, _portalId As Integer) As IEnumerable(Of Links)
-        Dim rep As IEnumerable(Of Links)
+        Dim result As IEnumerable(Of Links)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE LinkCategoryID = @0 AND PortalID = @1", _linkCategoryID, _portalId)
+            result = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE LinkCategoryID = @0 AND PortalID = @1", _linkCategoryID, _portalId)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     ''' <summary>
     ''' Scoped by module, not portal. A portal with several modules keeps separate link lists.
     ''' </summary>
     Public Function GetLinksByModuleIDIsApproved(_moduleID As Integer, _isApproved As Boolean) As IEnumerable(Of Links)
-        Dim rep As IEnumerable(Of Links)
+        Dim result As IEnumerable(Of Links)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE ModuleID = @0 AND IsApproved = @1", _moduleID, _isApproved)
+            result = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE ModuleID = @0 AND IsApproved = @1", _moduleID, _isApproved)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetLinksByModuleIDIsApprovedLinksCategoryID(_moduleID As Integer, _isApproved As Boolean, _linksCategoryID As Integer) As IEnumerable(Of Links)
-        Dim rep As IEnumerable(Of Links)
+        Dim result As IEnumerable(Of Links)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE ModuleID = @0 AND IsApproved = @1 AND LinkCategoryID = @2", _moduleID, _isApproved, _linksCategoryID)
+            result = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE ModuleID = @0 AND IsApproved = @1 AND LinkCategoryID = @2", _moduleID, _isApproved, _linksCategoryID)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     ''' <summary>
@@ -110,23 +110,23 @@ Public Class LinksController
     ''' example all links waiting for approval.
     ''' </summary>
     Public Function GetLinksByIsApproved(_isApproved As Boolean) As IEnumerable(Of Links)
-        Dim rep As IEnumerable(Of Links)
+        Dim result As IEnumerable(Of Links)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE IsApproved = @0", _isApproved)
+            result = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE IsApproved = @0", _isApproved)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     Public Function GetLinksByPortal(_portalId As Integer) As IEnumerable(Of Links)
-        Dim rep As IEnumerable(Of Links)
+        Dim result As IEnumerable(Of Links)
 
         Using ctx As IDataContext = DataContext.Instance()
-            rep = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE PortalID = @0", _portalId)
+            result = ctx.ExecuteQuery(Of Links)(CommandType.Text, "WHERE PortalID = @0", _portalId)
         End Using
 
-        Return rep
+        Return result
     End Function
 
     ''' <summary>
@@ -164,8 +164,8 @@ Public Class LinksController
 
     Public Sub DeleteLinksByLinksID(_LinksID As Integer)
         ' Loads the link first because Delete takes an entity.
-        Dim rep As Links = GetLinksByLinksID(_LinksID)
-        DeleteLinks(rep)
+        Dim t As Links = GetLinksByLinksID(_LinksID)
+        DeleteLinks(t)
     End Sub
 
     Public Sub UpdateLinks(t As Links)
