@@ -70,12 +70,12 @@ End Class
 Public Class FaqsController
 
     Public Function GetFaqsAll() As IEnumerable(Of Faqs)
-        Dim tbl As IEnumerable(Of Faqs)
+        Dim result As IEnumerable(Of Faqs)
         Using ctx As IDataContext = DataContext.Instance()
             Dim rep As IRepository(Of Faqs) = ctx.GetRepository(Of Faqs)()
-            tbl = rep.Get()
+            result = rep.Get()
         End Using
-        Return tbl
+        Return result
     End Function
 
     Public Function GetFaqsByFaqsID(ByVal _faqId As Integer) As Faqs
@@ -105,27 +105,27 @@ Public Class FaqsController
 
 
     Public Function GetFaqsByPortal(ByVal _portalId As Integer) As IEnumerable(Of Faqs)
-        Dim tbl As IEnumerable(Of Faqs)
+        Dim result As IEnumerable(Of Faqs)
         Using ctx As IDataContext = DataContext.Instance()
-            tbl = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE PortalID = @0", _portalId)
+            result = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE PortalID = @0", _portalId)
         End Using
-        Return tbl
+        Return result
     End Function
 
     Public Function GetFaqsByIsApproved(ByVal _isApproved As Boolean) As IEnumerable(Of Faqs)
-        Dim tbl As IEnumerable(Of Faqs)
+        Dim result As IEnumerable(Of Faqs)
         Using ctx As IDataContext = DataContext.Instance()
-            tbl = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE isApproved = @0", _isApproved)
+            result = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE isApproved = @0", _isApproved)
         End Using
-        Return tbl
+        Return result
     End Function
     Public Function GetFaqsByModuleIDAndIsApproved(ByVal _moduleId As Integer, ByVal _isApproved As Boolean) As IEnumerable(Of Faqs)
-        Dim tbl As IEnumerable(Of Faqs)
+        Dim result As IEnumerable(Of Faqs)
         Using ctx As IDataContext = DataContext.Instance()
             ' Rows must match both the module and the approval flag.
-            tbl = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE moduleId = @0 AND isApproved = @1", _moduleId, _isApproved)
+            result = ctx.ExecuteQuery(Of Faqs)(System.Data.CommandType.Text, "WHERE moduleId = @0 AND isApproved = @1", _moduleId, _isApproved)
         End Using
-        Return tbl
+        Return result
     End Function
     Public Function GetFaqsBySentBy(ByVal _sentBy As Integer) As Faqs
         Dim _Faqs As Faqs
@@ -151,14 +151,14 @@ Public Class FaqsController
     End Sub
 
     Public Function GetModulesByPortalID(ByVal _PortalID As Integer) As IEnumerable(Of Faqs1)
-        Dim tbl As IEnumerable(Of Faqs1)
+        Dim result As IEnumerable(Of Faqs1)
         Using ctx As IDataContext = DataContext.Instance()
             ' The declared bound is 0, so the array holds only the PortalID parameter.
             Dim Params(0) As Object
             Params(0) = New SqlParameter("@PortalID", _PortalID)
-            tbl = ctx.ExecuteQuery(Of Faqs1)(System.Data.CommandType.StoredProcedure, "_CYTEREL_faqs_GetModulesByPortalID", Params)
+            result = ctx.ExecuteQuery(Of Faqs1)(System.Data.CommandType.StoredProcedure, "_CYTEREL_faqs_GetModulesByPortalID", Params)
         End Using
-        Return tbl
+        Return result
     End Function
 
     Public Sub CreateFaqs(ByVal t As Faqs)

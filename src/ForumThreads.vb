@@ -282,8 +282,8 @@ Public Class ForumThreadsController
     ''' rows already gone.
     ''' </summary>
     Public Sub DeleteForumThreadsByForumID(ByVal _forumID As Integer)
-        Dim ForumThread = GetForumThreadsByForumID(_forumID)
-        For Each f In ForumThread
+        Dim threads = GetForumThreadsByForumID(_forumID)
+        For Each f In threads
             DeleteForumThreads(f)
         Next
     End Sub
