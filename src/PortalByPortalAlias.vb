@@ -112,13 +112,13 @@ Public Class GetPortalAliasArrayByPortalIDController
     ''' an int parameter.
     ''' </summary>
     Public Function GetPortalAliasArrayByPortalID(_portalid As Object) As IEnumerable(Of PortalByPortalAlias)
-        Dim portals As IEnumerable(Of PortalByPortalAlias)
+        Dim result As IEnumerable(Of PortalByPortalAlias)
         Using dc As DotNetNuke.Data.IDataContext = DotNetNuke.Data.DataContext.Instance
-            portals = dc.ExecuteQuery(Of PortalByPortalAlias)(System.Data.CommandType.StoredProcedure, "GetPortalByPortalAliasID", New SqlClient.SqlParameter("@PortalId", _portalid))
+            result = dc.ExecuteQuery(Of PortalByPortalAlias)(System.Data.CommandType.StoredProcedure, "GetPortalByPortalAliasID", New SqlClient.SqlParameter("@PortalId", _portalid))
         End Using
-        ' The portals are assigned inside the Using block and returned after it. The data context
-        ' is therefore already disposed when the caller enumerates the result.
-        Return portals
+        ' The result is assigned inside the Using block and returned after it. The data context is
+        ' therefore already disposed when the caller enumerates it.
+        Return result
     End Function
 
 End Class
